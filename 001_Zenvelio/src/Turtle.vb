@@ -1,0 +1,7 @@
+''' <summary>
+''' Has no members; only the PerfolentaType attribute is declared.
+''' </summary>
+<PerfolentaType>
+Public Class Turtle
+
+End Class
