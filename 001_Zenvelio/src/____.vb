@@ -497,7 +497,7 @@ Public Class Речь
             Get
                 ' Each read fills a new map from the voice's additional attributes.
                 Dim Result As New Соответствие(Of String, String)
-                For Each val In m_VoiceInfo.AdditionalInfo
+                For Each val As KeyValuePair(Of String, String) In m_VoiceInfo.AdditionalInfo
                     Result.Вставить(val.Key, val.Value)
                 Next
                 Return Result

@@ -63,7 +63,7 @@ Public NotInheritable Class Структура(Of ТЗначение)
         ' Loading replaces the whole content. If a duplicate key throws partway through, the pairs
         ' added before it remain.
         m_Dict.Clear()
-        For Each val In Коллекция
+        For Each val As КлючИЗначение(Of String, ТЗначение) In Коллекция
             If Not m_Dict.TryAdd(val.Ключ.ToString, val.Значение) Then
                 Throw New Exception("Ключ " & val.Ключ.ToString & "уже существует.")
             End If
@@ -73,7 +73,7 @@ Public NotInheritable Class Структура(Of ТЗначение)
     Public Sub ЗагрузитьЗначения(ПрефиксКлюча As String, Коллекция As IEnumerable(Of ТЗначение))
         m_Dict.Clear()
         Dim i As Integer = 0
-        For Each val In Коллекция
+        For Each val As ТЗначение In Коллекция
             ' Each key is the prefix plus the zero-based position. Example: prefix "item" with
             ' three values gives item0, item1, item2.
             If Not m_Dict.TryAdd(ПрефиксКлюча & i.ToString, val) Then
@@ -208,7 +208,7 @@ Public NotInheritable Class Структура(Of ТЗначение)
             ' value, mean both hold the same key set. Only this instance is locked; the other one
             ' is enumerated without a lock.
             If m_Dict.Count <> СтруктураДляСравнения.Количество Then Return False
-            For Each Val In СтруктураДляСравнения
+            For Each Val As КлючИЗначение(Of String, ТЗначение) In СтруктураДляСравнения
                 If Not m_Dict.ContainsKey(Val.Ключ) Then Return False
                 If Not m_Dict(Val.Ключ).Equals(Val.Значение) Then Return False
             Next
@@ -232,7 +232,7 @@ Public NotInheritable Class Структура(Of ТЗначение)
     ''' snapshot and tolerates changes made while it runs.
     ''' </summary>
     Private Iterator Function GetList() As IEnumerator(Of КлючИЗначение(Of String, ТЗначение))
-        For Each val In m_Dict
+        For Each val As KeyValuePair(Of String, ТЗначение) In m_Dict
             Yield New КлючИЗначение(Of String, ТЗначение)(val.Key, val.Value)
         Next
     End Function
