@@ -1,0 +1,15 @@
+Partial Public Class ПеречислительРядТ(Of Т)
+
+    ''' <summary>
+    ''' Compares against yielded values, which are function results.
+    ''' </summary>
+    Private Function Contains(item As Т) As Boolean Implements ICollection(Of Т).Contains
+        Using z1 = GetEnumeratorImpl()
+            Do While z1.MoveNext
+                If EqualityComparer(Of Т).Default.Equals(item, z1.Current) Then Return True
+            Loop
+        End Using
+        Return False
+    End Function
+
+End Class
