@@ -1,0 +1,41 @@
+Imports System.Drawing
+Imports System.IO
+
+Public Class Issue5_GraphicsTests
+
+    Private Shared Function ВременныйФайл(Имя As String, Данные As Byte()) As String
+        Dim Путь As String = Path.Combine(Path.GetTempPath(), "issue5_" & Guid.NewGuid().ToString("N") & Имя)
+        File.WriteAllBytes(Путь, Данные)
+        Return Путь
+    End Function
+
+    <Fact>
+    Sub C3_КартинкаИзPNM()
+        Dim Заголовок As Byte() = System.Text.Encoding.ASCII.GetBytes("P6" & vbLf & "# c" & vbLf & "2 1" & vbLf & "255" & vbLf)
+        Dim Путь As String = ВременныйФайл(".ppm", Заголовок.Concat({CByte(255), CByte(0), CByte(0), CByte(0), CByte(0), CByte(255)}).ToArray())
+        Using К As New Картинка(Путь)
+            Assert.Equal(2.0, К.Ширина)
+            Assert.Equal(1.0, К.Высота)
+            Dim bmp As Bitmap = CType(К, Bitmap)
+            Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), bmp.GetPixel(0, 0).ToArgb())
+            Assert.Equal(Color.FromArgb(0, 0, 255).ToArgb(), bmp.GetPixel(1, 0).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ЧтениеPNM_ТекстовыеИPAM()
+        ' P1: 1 is black, digits may touch; P2 scales by maxval; P7 grey+alpha.
+        Dim p1 As String = ВременныйФайл(".pbm", System.Text.Encoding.ASCII.GetBytes("P1 3 1" & vbLf & "1 01"))
+        Dim p2 As String = ВременныйФайл(".pgm", System.Text.Encoding.ASCII.GetBytes("P2 1 1 4 2"))
+        Dim p7 As String = ВременныйФайл(".pam", System.Text.Encoding.ASCII.GetBytes("P7" & vbLf & "WIDTH 1" & vbLf & "HEIGHT 1" & vbLf & "DEPTH 2" & vbLf & "MAXVAL 255" & vbLf & "TUPLTYPE GRAYSCALE_ALPHA" & vbLf & "ENDHDR" & vbLf).Concat({CByte(200), CByte(128)}).ToArray())
+        Using a As New Картинка(p1), b As New Картинка(p2), c As New Картинка(p7)
+            Dim ba As Bitmap = CType(a, Bitmap)
+            Assert.Equal({Color.Black.ToArgb(), Color.White.ToArgb(), Color.Black.ToArgb()}, {ba.GetPixel(0, 0).ToArgb(), ba.GetPixel(1, 0).ToArgb(), ba.GetPixel(2, 0).ToArgb()})
+            Assert.Equal(Color.FromArgb(127, 127, 127).ToArgb(), CType(b, Bitmap).GetPixel(0, 0).ToArgb())
+            Dim pc As Color = CType(c, Bitmap).GetPixel(0, 0)
+            Assert.Equal(128, CInt(pc.A))
+            Assert.InRange(CInt(pc.R), 199, 201)
+        End Using
+    End Sub
+
+End Class
