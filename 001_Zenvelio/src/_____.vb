@@ -354,6 +354,7 @@ Public NotInheritable Class Цвета
         ' K is the distance of the brightest channel from full, so at least one of C, M and Y is
         ' 0. For (255, 128, 0): K = 0, C = 0, M is about 0.498 and Y = 1.
         Dim dK As Double = 1 - Math.Max(Math.Max(dR, dG), dB)
+        If dK = 1 Then Return New CMYK(0, 0, 0, 1)
 
         Dim dC As Double = (1 - dR - dK) / (1 - dK)
         Dim dM As Double = (1 - dG - dK) / (1 - dK)
@@ -471,11 +472,11 @@ Public NotInheritable Class Цвета
     ''' Преобразовать HSV в Цвет
     ''' </summary>
     ''' <param name="H">H</param>
-    ''' <param name="S">S</param>
-    ''' <param name="V">V</param>
+    ''' <param name="S">S 0..100</param>
+    ''' <param name="V">V 0..100</param>
     ''' <returns>Цвет</returns>
     Public Shared Function FromHSV(H As Integer, S As Integer, V As Integer) As Цвет
-        Return FromHSV(New HSV(H, S, V))
+        Return FromHSV(New HSV(H, S / 100, V / 100))
     End Function
 
     ''' <summary>

@@ -9,6 +9,45 @@ Public Class Issue5_GraphicsTests
         Return Путь
     End Function
 
+    Private Shared Function RGB(Ц As Цвет) As String
+        Return Ц.Красный & "," & Ц.Зеленый & "," & Ц.Синий
+    End Function
+
+    <Fact>
+    Sub C1_Цвета()
+        Dim Красный As Цвет = Цвета.FromHtml("#FF0000")
+        Assert.Equal("255,0,0", RGB(Красный))
+        Assert.Equal("#0A0B0C", Цвета.ToHtml(New Цвет(10, 11, 12)))
+        Assert.Equal(&HFF, Цвета.ToOLE(Красный))
+        Assert.Equal("0,0,255", RGB(Цвета.FromWin32(&HFF0000)))
+        Dim hsl As Цвета.HSL = Цвета.ToHSL(Красный)
+        Assert.Equal({0.0F, 1.0F, 0.5F}, {CSng(hsl.H), hsl.S, hsl.L})
+        Assert.Equal("0,255,0", RGB(Цвета.FromHSL(120, 1, 0.5)))
+        Dim hsv As Цвета.HSV = Цвета.ToHSV(New Цвет(255, 255, 0))
+        Assert.Equal({60.0, 1.0, 1.0}, {hsv.H, hsv.S, hsv.V})
+        Assert.Equal("0,0,255", RGB(Цвета.FromHSV(New Цвета.HSV(240, 1, 1))))
+        Assert.Equal("0,255,0", RGB(Цвета.ОттенокНасыщенностьЯркость(120, 100, 100)))
+        Dim cmyk As Цвета.CMYK = Цвета.ToCMYK(New Цвет(255, 128, 0))
+        Assert.Equal({0.0, 0.0, 1.0}, {cmyk.C, cmyk.K, cmyk.Y})
+        Assert.Equal("255,0,0", RGB(Цвета.FromCMYK(0, 1, 1, 0)))
+        Dim yuv As Цвета.YUV = Цвета.ToYUV(New Цвет(255, 255, 255))
+        Assert.Equal({255.0, 128.0, 128.0}, {Math.Round(yuv.Y, 6), Math.Round(yuv.U, 6), Math.Round(yuv.V, 6)})
+        Assert.Equal("255,255,255", RGB(Цвета.FromYUV(255, 128, 128)))
+        Assert.Equal("255,255,255", RGB(Цвета.FromYCbCr(Цвета.ToYCbCr(New Цвет(255, 255, 255)))))
+        Assert.Equal("255,0,0", RGB(Цвета.Красный))
+        Assert.Equal(255, CType(Цвета.Случайный, Color).A)
+        Assert.Equal("activeborder", Цвета.ToHtml(Цвета.ГраницаАктивногоОкна))
+    End Sub
+
+    <Fact>
+    Sub Цвета_КраевыеЗначения()
+        ' The Integer overload takes percent like ОттенокНасыщенностьЯркость; black has K = 1.
+        Assert.Equal("0,255,0", RGB(Цвета.FromHSV(120, 100, 100)))
+        Dim cmyk As Цвета.CMYK = Цвета.ToCMYK(Цвета.Черный)
+        Assert.Equal({0.0, 0.0, 0.0, 1.0}, {cmyk.C, cmyk.M, cmyk.Y, cmyk.K})
+        Assert.Equal("0,0,0", RGB(Цвета.FromCMYK(cmyk)))
+    End Sub
+
     <Fact>
     Sub C3_КартинкаИзPNM()
         Dim Заголовок As Byte() = System.Text.Encoding.ASCII.GetBytes("P6" & vbLf & "# c" & vbLf & "2 1" & vbLf & "255" & vbLf)
