@@ -249,7 +249,7 @@ Public Class Точка
     ''' Преобразователь типа из Точка в Windows.Point.
     ''' </summary>
     Public Overloads Shared Widening Operator CType(ByVal Значение As Точка) As Windows.Point
-        Return New Windows.Point(CSng(Значение.Лево), CSng(Значение.Верх))
+        Return New Windows.Point(Значение.Лево, Значение.Верх)
     End Operator
 #End Region 'Преобразователи
 

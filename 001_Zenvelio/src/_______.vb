@@ -142,7 +142,7 @@ Public Structure Отступы
     <EnglishAlias("Size")>
     Public ReadOnly Property Размер As Size
         Get
-            Return _Размер
+            Return New Size(Горизонтальные, Вертикальные)
         End Get
     End Property
 

@@ -49,6 +49,39 @@ Public Class Issue5_GraphicsTests
     End Sub
 
     <Fact>
+    Sub C2_ФигурыИЗначения()
+        Dim т As New Треугольник(New Точка(0, 0), New Точка(4, 0), New Точка(0, 3))
+        Assert.Equal({3, 3}, {т.ЧислоТочек, т.ЧислоЛиний})
+        т.Верх(2) = 6
+        Dim л As Линия = т.Скопировать().Линия(2)
+        Assert.Equal({0.0, 6.0, 0.0, 0.0}, {л.X1, л.Y1, л.X2, л.Y2})
+        Assert.Equal(4.0, т(1).Лево)
+        Assert.Throws(Of Exception)(Sub() т.ЗамкнутаяФигура = False)
+        Dim p As Точка = New PointF(1.5F, 2.5F)
+        Assert.Equal(New Point(2, 2), CType(p, Point))
+        Dim pos As Позиция = p
+        pos.Колонка = 7
+        Dim wp As System.Windows.Point = pos
+        Assert.Equal(New System.Windows.Point(7, 2.5), wp)
+        Dim r As Размер = New Size(3, 4)
+        Assert.Equal(New System.Windows.Size(3, 4), CType(r, System.Windows.Size))
+        Assert.Equal(New SizeF(3, 4), r.SizeF())
+        Dim о As Отступы = New System.Windows.Forms.Padding(1, 2, 3, 4)
+        Assert.True(о + New Отступы(1) = New Отступы(2, 3, 4, 5))
+        Assert.Equal({-1.0, 4.0, 6.0}, {о.Все, о.Горизонтальные, о.Вертикальные})
+        о.Все = 2
+        Assert.Equal(New System.Windows.Forms.Padding(2), CType(о, System.Windows.Forms.Padding))
+    End Sub
+
+    <Fact>
+    Sub C2_ПреобразованияБезПотерь()
+        ' Widening Точка -> Windows.Point keeps the Double; Отступы.Размер is (Горизонтальные; Вертикальные) as Padding.Size.
+        Dim wp As System.Windows.Point = New Точка(0.1, 0.2)
+        Assert.Equal(New System.Windows.Point(0.1, 0.2), wp)
+        Assert.Equal(New System.Windows.Forms.Padding(1, 2, 3, 4).Size, New Отступы(1, 2, 3, 4).Размер)
+    End Sub
+
+    <Fact>
     Sub C3_КартинкаИзPNM()
         Dim Заголовок As Byte() = System.Text.Encoding.ASCII.GetBytes("P6" & vbLf & "# c" & vbLf & "2 1" & vbLf & "255" & vbLf)
         Dim Путь As String = ВременныйФайл(".ppm", Заголовок.Concat({CByte(255), CByte(0), CByte(0), CByte(0), CByte(0), CByte(255)}).ToArray())
