@@ -504,6 +504,14 @@ Public Class Картинка
 
 #Region "Эффекты картинки"
 
+    ''' <summary>
+    ''' Steps p over the padding at the end of a row of a 24 bpp lock; False once p reaches pEnd.
+    ''' </summary>
+    Private Shared Function ЕстьПиксель(ByVal bmData As BitmapData, ByRef p As IntPtr, ByVal pEnd As Long) As Boolean
+        If (CLng(p) - CLng(bmData.Scan0)) Mod bmData.Stride = bmData.Width * 3 Then p += bmData.Stride - bmData.Width * 3
+        Return CLng(p) <> pEnd
+    End Function
+
 #Region "Bilevel"
     ''' <summary>
     '''   Apply bi-level effect
@@ -533,8 +541,8 @@ Public Class Картинка
             ' offset 0 is blue and offset 2 is red.
             Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
             Dim pData As IntPtr = bmData.Scan0
-            Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
-            While CInt(pData) <> pEnd
+            Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
+            While ЕстьПиксель(bmData, pData, pEnd)
                 ' A sum equal to the threshold counts as dark. With threshold 300, the pixel (100,
                 ' 100, 100) gets ТемныйЦвет.
                 If CInt(Marshal.ReadByte(pData)) + Marshal.ReadByte(pData + 1) + Marshal.ReadByte(pData + 2) <= thresholdValue Then
@@ -572,9 +580,9 @@ Public Class Картинка
     Private Shared Sub ApplyBrightness(ByRef bmp As Bitmap, ByVal brightnessValue As Byte)
         Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
         Dim temp As Integer = 0
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             ' Adding a Byte can only raise a channel. Sums above 255 clamp, so 200 + 80 gives 255.
             temp = CInt(Marshal.ReadByte(pData + 2)) + brightnessValue
             If temp < 0 Then temp = 0
@@ -613,9 +621,9 @@ Public Class Картинка
     Private Shared Sub ApplyColor(ByRef bmp As Bitmap, ByVal c As Drawing.Color)
         Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
         Dim temp As Integer = 0
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             ' Each channel of c is added and clamped. Overlaying (0, 0, 255) on (10, 20, 200)
             ' gives (10, 20, 255).
             temp = CInt(Marshal.ReadByte(pData + 2)) + c.R
@@ -662,8 +670,8 @@ Public Class Картинка
         ' example (255, 0, 0) and (0, 0, 255).
         Dim extraction As Integer = CInt(extractionColor.R) + extractionColor.G + extractionColor.B
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
-        While CInt(pData) <> pEnd
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
+        While ЕстьПиксель(bmData, pData, pEnd)
             Dim total As Integer = CInt(Marshal.ReadByte(pData)) + Marshal.ReadByte(pData + 1) + Marshal.ReadByte(pData + 2)
             ' Pixels whose sum differs by the threshold or more get otherPixelsColor. A threshold
             ' of 0 therefore replaces every pixel.
@@ -698,11 +706,11 @@ Public Class Картинка
     Private Shared Sub ApplyColorSubstitution(ByRef bmp As Bitmap, ByVal threshold As Integer, ByVal sourceColor As Drawing.Color, ByVal newColor As Drawing.Color)
         Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim source As Integer = CInt(sourceColor.R) + sourceColor.G + sourceColor.B
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             Dim total As Integer = CInt(Marshal.ReadByte(pData)) + Marshal.ReadByte(pData + 1) + Marshal.ReadByte(pData + 2)
             ' The test is strictly less than, so a threshold of 0 or below replaces nothing.
             If Math.Abs(source - total) < threshold Then
@@ -737,7 +745,7 @@ Public Class Картинка
         If contrastValue >= -100 AndAlso contrastValue <= 100 Then
             Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
             Dim pData As IntPtr = bmData.Scan0
-            Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+            Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
             Dim temp As Double = 0
 
@@ -746,7 +754,7 @@ Public Class Картинка
 
             contrast *= contrast
 
-            While CInt(pData) <> pEnd
+            While ЕстьПиксель(bmData, pData, pEnd)
                 temp = Marshal.ReadByte(pData) / 255.0
 
                 temp -= 0.5
@@ -1022,7 +1030,7 @@ Public Class Картинка
             Dim strideX As Integer = stride * 2
             Dim width As Integer = bmp.Width - 2
             Dim height As Integer = bmp.Height - 2
-            Dim pEnd As Integer = CInt(pTargetData) + sourceData.Stride * sourceData.Height
+            Dim pEnd As Long = CLng(pTargetData) + sourceData.Stride * sourceData.Height
 
             ' The 3×3 window starts at pSourceData. The result goes to the window's centre, one
             ' row down (stride) and one pixel right (+3 bytes).
@@ -1066,6 +1074,8 @@ Public Class Картинка
                     pTargetData += 3
                     pSourceData += 3
                 Next
+                pTargetData += stride - width * 3
+                pSourceData += stride - width * 3
             Next
 
             bmp.UnlockBits(sourceData)
@@ -1104,7 +1114,7 @@ Public Class Картинка
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
 
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim position As Integer = 0
 
@@ -1115,7 +1125,7 @@ Public Class Картинка
         Dim ix As Integer = 0
         Dim iy As Integer = 0
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
 
             ' position counts pixels in the order the pointer walks the buffer. Mod and \ split it
             ' into column and row.
@@ -1174,12 +1184,12 @@ Public Class Картинка
         Dim stride As Integer = bmData.Stride
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
         Dim position As Integer = 0
         Dim px As Integer
         Dim sourceOffset As Integer = 0
         Dim ix As Integer = 0
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             px = position Mod width
             Dim py As Integer = position \ width
             ix = width - (px + 1)
@@ -1228,7 +1238,7 @@ Public Class Картинка
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
 
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim position As Integer = 0
 
@@ -1238,7 +1248,7 @@ Public Class Картинка
         Dim sourceOffset As Integer = 0
         Dim iy As Integer = 0
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
 
             px = position Mod width
             py = position \ width
@@ -1298,9 +1308,9 @@ Public Class Картинка
 
         Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
 
             ' out = 255·(in/255)^(1/g), rounded by adding 0.5 before truncating. With g = 2, 64
             ' becomes 128. A g above 1 brightens, a g below 1 darkens, and 0 and 255 stay fixed.
@@ -1371,11 +1381,11 @@ Public Class Картинка
         Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
 
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim gray As Object
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             ' Uses the ITU-R BT.601 luma weights 0.299, 0.587 and 0.114 for R, G and B. The result
             ' is truncated.
             gray = Math.Truncate(0.299R * Marshal.ReadByte(pData + 2) + 0.587R * Marshal.ReadByte(pData + 1) + 0.114R * Marshal.ReadByte(pData))
@@ -1415,7 +1425,7 @@ Public Class Картинка
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
 
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim sourceOffset As Integer = 0
         Dim position As Integer = 0
@@ -1434,7 +1444,7 @@ Public Class Картинка
         Dim offsetX As Integer = 0
         Dim offsetY As Integer = 0
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
 
             ' Cell sizes must be nonzero, because an integer Mod by zero throws
             ' DivideByZeroException.
@@ -1494,8 +1504,8 @@ Public Class Картинка
         '   Image buffer
         Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
-        While CInt(pData) <> pEnd
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
+        While ЕстьПиксель(bmData, pData, pEnd)
             Marshal.WriteByte(pData, CByte(255 - Marshal.ReadByte(pData)))
             Marshal.WriteByte(pData + 1, CByte(255 - Marshal.ReadByte(pData + 1)))
             Marshal.WriteByte(pData + 2, CByte(255 - Marshal.ReadByte(pData + 2)))
@@ -1563,7 +1573,7 @@ Public Class Картинка
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
 
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim sourceOffset As Integer = 0
         Dim position As Integer = 0
@@ -1582,7 +1592,7 @@ Public Class Картинка
         Dim offsetX As Integer = 0
         Dim offsetY As Integer = 0
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
 
             ' Cell sizes must be nonzero, because an integer Mod by zero throws
             ' DivideByZeroException.
@@ -1653,9 +1663,9 @@ Public Class Картинка
     End Function
 
     Private Shared Function Mx(ByVal init As Integer, ByVal [end] As Integer, ByVal hist As Integer()) As Single
-        Dim sum As Integer = 0
+        Dim sum As Long = 0
         For i As Integer = init To [end]
-            sum += (i * hist(i))
+            sum += (CLng(i) * hist(i))
         Next
         Return sum
     End Function
@@ -1749,7 +1759,7 @@ Public Class Картинка
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
 
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim width As Integer = bmp.Width
         Dim height As Integer = bmp.Height
@@ -1770,7 +1780,7 @@ Public Class Картинка
 
         ' A new Random is seeded from the clock on each call, so results differ between runs.
         Dim r As New Random()
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             px = position Mod width
             py = position \ width
 
@@ -1810,14 +1820,15 @@ Public Class Картинка
     Private Shared Sub ApplySepia(ByRef bmp As Bitmap, ByVal depth As Integer)
         Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
         Dim pData As IntPtr = bmData.Scan0
-        Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
+        Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
 
         Dim temp As Integer = 0
 
-        While CInt(pData) <> pEnd
-            ' Only blue receives the grey value. Red and green are then raised from their original
-            ' values.
+        While ЕстьПиксель(bmData, pData, pEnd)
+            ' All three channels take the grey value, then red and green are raised from it.
             Marshal.WriteByte(pData, CByte(0.299R * Marshal.ReadByte(pData + 2) + Marshal.ReadByte(pData + 1) * 0.587R + Marshal.ReadByte(pData) * 0.114R))
+            Marshal.WriteByte(pData + 1, Marshal.ReadByte(pData))
+            Marshal.WriteByte(pData + 2, Marshal.ReadByte(pData))
 
             ' Red gains twice depth and green gains depth, both clamped at 255, so depth 20 adds
             ' 40 and 20. A negative depth that pushes a channel below 0 makes CByte throw
@@ -1932,7 +1943,7 @@ Public Class Картинка
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
 
-        Dim pEnd As Integer = CInt(pData) + stride * height
+        Dim pEnd As Long = CLng(pData) + stride * height
 
         Dim sourceOffset As Integer = 0
 
@@ -1952,7 +1963,7 @@ Public Class Картинка
         Dim vectorDeep As Double = 0
         Dim vectorArc As Double = 0
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             px = position Mod width
             py = position \ width
 
@@ -2012,8 +2023,8 @@ Public Class Картинка
         If thresholdValue >= 0 AndAlso thresholdValue <= MAX_LEVEL Then
             Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
             Dim pData As IntPtr = bmData.Scan0
-            Dim pEnd As Integer = CInt(pData) + bmData.Stride * bmData.Height
-            While CInt(pData) <> pEnd
+            Dim pEnd As Long = CLng(pData) + bmData.Stride * bmData.Height
+            While ЕстьПиксель(bmData, pData, pEnd)
                 ' A sum equal to the threshold goes black. With threshold 384, (128, 128, 128)
                 ' turns black and (129, 128, 128) turns white.
                 If CInt(Marshal.ReadByte(pData)) + Marshal.ReadByte(pData + 1) + Marshal.ReadByte(pData + 2) <= thresholdValue Then
@@ -2063,7 +2074,7 @@ Public Class Картинка
         Dim pData As IntPtr = bmData.Scan0
         Dim pSourceData As IntPtr = _sourceData.Scan0
 
-        Dim pEnd As Integer = CInt(pData) + stride * height
+        Dim pEnd As Long = CLng(pData) + stride * height
 
         Dim sourceOffset As Integer = 0
 
@@ -2083,7 +2094,7 @@ Public Class Картинка
         Dim vectorDeep As Double = 0
         Dim vectorArc As Double = 0
 
-        While CInt(pData) <> pEnd
+        While ЕстьПиксель(bmData, pData, pEnd)
             px = position Mod width
             py = position \ width
 

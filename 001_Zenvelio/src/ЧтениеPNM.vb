@@ -16,7 +16,8 @@ Friend NotInheritable Class ЧтениеPNM
     End Function
 
     Private Function Read() As Image
-        If m_Data.Length < 3 OrElse m_Data(0) <> 80 OrElse m_Data(1) < 49 OrElse m_Data(1) > 55 Then Throw New Exception("Файл не в формате PNM.")
+        ' Не PNM (например, имя без расширения): Nothing, картинку читает декодер платформы.
+        If m_Data.Length < 3 OrElse m_Data(0) <> 80 OrElse m_Data(1) < 49 OrElse m_Data(1) > 55 Then Return Nothing
         Dim Вид As Integer = m_Data(1) - 48
         Dim Ширина, Высота As Integer, Глубина As Integer = 1, МаксЗначение As Integer = 1
         m_Pos = 2

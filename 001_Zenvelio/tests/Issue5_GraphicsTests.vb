@@ -81,6 +81,63 @@ Public Class Issue5_GraphicsTests
         Assert.Equal(New System.Windows.Forms.Padding(1, 2, 3, 4).Size, New Отступы(1, 2, 3, 4).Размер)
     End Sub
 
+    Private Shared Function Пиксель(К As Картинка, x As Integer, y As Integer) As String
+        Dim c As Color = CType(К, Bitmap).GetPixel(x, y)
+        Return c.R & "," & c.G & "," & c.B
+    End Function
+
+    Private Shared Function Залитая(Ширина As Integer, Высота As Integer, Цвет As Color) As Картинка
+        Dim К As New Картинка(Ширина, Высота)
+        Using g As Graphics = Graphics.FromImage(CType(К, Bitmap))
+            g.Clear(Цвет)
+        End Using
+        Return К
+    End Function
+
+    <Fact>
+    Sub C3_Картинка()
+        Using К As Картинка = Залитая(3, 2, Color.FromArgb(10, 20, 30))
+            Assert.Equal(ТипКартинки.Bitmap, К.Тип)
+            Assert.Equal(3.0, К.Размер.Ширина)
+            К.ЭффектНегатив()
+            Assert.Equal("245,235,225", Пиксель(К, 2, 1))
+            Dim Путь As String = Path.Combine(Path.GetTempPath(), "issue5_" & Guid.NewGuid().ToString("N") & ".png")
+            К.Записать(Путь)
+            Using Поток As New FileStream(Путь, FileMode.Open), К2 As New Картинка(Поток)
+                Assert.Equal("245,235,225", Пиксель(К2, 0, 0))
+            End Using
+            Dim Данные As ДвоичныеДанные = К.ПолучитьДвоичныеДанные(".bmp")
+            Assert.Equal(CByte(AscW("B"c)), Данные.Буфер(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub C3_Эффекты_СтрокиИКаналы()
+        ' 1 x 3 in 24 bpp has a row of 3 bytes plus 1 byte of padding: every row must get the same colour.
+        Using К As Картинка = Залитая(1, 3, Color.Black)
+            К.ЭффектНаложениеЦвета(New Цвет(0, 0, 100))
+            Assert.Equal({"0,0,100", "0,0,100", "0,0,100"}, {Пиксель(К, 0, 0), Пиксель(К, 0, 1), Пиксель(К, 0, 2)})
+        End Using
+        ' The 3 x 3 filter must treat every inner row alike: black columns 0-1, white columns 2-3.
+        Using К As Картинка = Залитая(4, 4, Color.Black)
+            Using g As Graphics = Graphics.FromImage(CType(К, Bitmap))
+                g.FillRectangle(Brushes.White, 2, 0, 2, 4)
+            End Using
+            К.ЭффектРазмытиеПоГауссу(4)
+            Assert.Equal({"63,63,63", "191,191,191", "63,63,63", "191,191,191"}, {Пиксель(К, 1, 1), Пиксель(К, 2, 1), Пиксель(К, 1, 2), Пиксель(К, 2, 2)})
+        End Using
+        ' Sepia: all channels take the grey value (29 for pure blue), then red gains 2 x depth and green depth.
+        Using К As Картинка = Залитая(2, 1, Color.Blue)
+            К.ЭффектСепия(20)
+            Assert.Equal("69,49,29", Пиксель(К, 1, 0))
+        End Using
+        ' Otsu on a bright picture of 9 Mpx: the weighted histogram sum passes the Integer range.
+        Using К As Картинка = Залитая(3000, 3000, Color.White)
+            К.ЭффектЧернобелоеМетодомОцу()
+            Assert.Equal("255,255,255", Пиксель(К, 2999, 2999))
+        End Using
+    End Sub
+
     <Fact>
     Sub C3_КартинкаИзPNM()
         Dim Заголовок As Byte() = System.Text.Encoding.ASCII.GetBytes("P6" & vbLf & "# c" & vbLf & "2 1" & vbLf & "255" & vbLf)
@@ -107,6 +164,14 @@ Public Class Issue5_GraphicsTests
             Dim pc As Color = CType(c, Bitmap).GetPixel(0, 0)
             Assert.Equal(128, CInt(pc.A))
             Assert.InRange(CInt(pc.R), 199, 201)
+        End Using
+        ' A file without extension that is not PNM goes to the platform decoder.
+        Dim БезРасширения As String = Path.ChangeExtension(p7, Nothing)
+        Using b As New Bitmap(1, 1)
+            b.Save(БезРасширения, Imaging.ImageFormat.Png)
+        End Using
+        Using d As New Картинка(БезРасширения)
+            Assert.Equal(1.0, d.Ширина)
         End Using
     End Sub
 
