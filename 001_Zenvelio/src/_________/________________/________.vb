@@ -28,6 +28,8 @@ Public Class Линейная
     ''' </summary>
     Public Sub New(КоэффициентНаклонаФункции As Integer)
         КоэффициентНаклона = КоэффициентНаклонаФункции
+        БазовыйВходнойДиапазон = New ДиапазонЗначений(Double.NegativeInfinity, Double.PositiveInfinity)
+        БазовыйВыходнойДиапазон = New ДиапазонЗначений(Double.NegativeInfinity, Double.PositiveInfinity)
     End Sub
 
     ''' <summary>
