@@ -361,3 +361,39 @@ Public Class HTTPОтвет
 
     End Class    ' HttpResponseBody
 End Class    ' HTTPОтвет
+
+''' <summary>
+''' Выполняет HTTP-запросы и возвращает ответы сервера как объекты HTTPОтвет.
+''' </summary>
+<PerfolentaType()> _
+<EnglishAlias("Http")> _
+Public Class Http
+
+    ''' <summary>
+    ''' Выполняет запрос GET. Тело ответа хранится в памяти (больше 5MB - во временном файле).
+    ''' </summary>
+    ''' <param name="Адрес">Адрес ресурса</param>
+    <EnglishAlias("Get")> _
+    Public Shared Function Получить(Адрес As String) As HTTPОтвет
+        Return New HTTPОтвет(GetResponse(Адрес))
+    End Function
+
+    ''' <summary>
+    ''' Выполняет запрос GET и записывает тело ответа в указанный файл.
+    ''' </summary>
+    ''' <param name="Адрес">Адрес ресурса</param>
+    ''' <param name="ИмяФайла">Файл для тела ответа</param>
+    <EnglishAlias("DownloadToFile")> _
+    Public Shared Function ЗагрузитьВФайл(Адрес As String, ИмяФайла As String) As HTTPОтвет
+        Return New HTTPОтвет(GetResponse(Адрес), ИмяФайла)
+    End Function
+
+    Private Shared Function GetResponse(Адрес As String) As HttpWebResponse
+        Try
+            Return DirectCast(WebRequest.Create(Адрес).GetResponse(), HttpWebResponse)
+        Catch ex As WebException When TypeOf ex.Response Is HttpWebResponse
+            ' A status of 400 or more arrives as an exception that still carries the response.
+            Return DirectCast(ex.Response, HttpWebResponse)
+        End Try
+    End Function
+End Class

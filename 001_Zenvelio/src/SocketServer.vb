@@ -491,14 +491,15 @@ Public Class TCPКлиент
             ' 1024 bytes, then up to 476.
             Dim len = If(checkLimit, Math.Min(limit, 1024), 1024)
             ' The first Read blocks until some data arrives, the peer closes (0 bytes), or
-            ' ReadTimeout expires. The loop then continues only while bytes are already buffered,
-            ' so the result is whatever has arrived so far, not necessarily a whole message.
+            ' ReadTimeout expires. The loop then continues only while bytes are already buffered
+            ' and the limit is not reached, so the result is whatever has arrived so far, not
+            ' necessarily a whole message.
             bytesRead = source.Read(buffer, 0, len)
             result.Write(buffer, 0, bytesRead)
             If checkLimit Then
                 limit -= bytesRead
             End If
-        Loop While source.DataAvailable
+        Loop While source.DataAvailable AndAlso (Not checkLimit OrElse limit > 0)
 
         If result.Length > 0 Then
             ' Rewound so callers read from the start. An empty stream is returned as is.
@@ -747,9 +748,9 @@ Public Class FTPФайл
                             pos = 2
                         End If
                     ElseIf pos = 1 Then
-                        ' A one-character second word advances pos by one, and a longer one by
-                        ' two.
-                        If word.Length <> 1 Then
+                        ' A numeric second word (the link count) advances pos by one, and any
+                        ' other by two.
+                        If Not IsNumeric(word) Then
                             pos += 1
                         End If
                     ElseIf pos = 4 AndAlso MONTH_NAMES.IndexOf(word & ";", StringComparison.OrdinalIgnoreCase) > -1 Then
@@ -784,7 +785,7 @@ Public Class FTPФайл
         Loop
 
         _Имя = name
-        _ПолноеИмя = path & name
+        _ПолноеИмя = _Путь & name
         _Расширение = System.IO.Path.GetExtension(name)
         _ИмяБезРасширения = System.IO.Path.GetFileNameWithoutExtension(name)
     End Sub
@@ -887,5 +888,51 @@ Public Class FTPФайл
     ''' </summary>
     Public Overridable Function ВСтроку() As String
         Return ПолноеИмя
+    End Function
+End Class
+
+''' <summary>
+''' Объект FTPСоединение хранит адрес FTP-сервера и учетные данные, создает запросы к серверу и читает содержимое каталогов в объекты FTPФайл.
+''' </summary>
+<PerfolentaType()> _
+<EnglishAlias("FTPConnection")> _
+Public Class FTPСоединение
+    Private _Сервер As String
+    Private _Порт As Integer
+    Private _credentials As NetworkCredential
+
+    Public Sub New(Сервер As String, Optional Порт As Integer = 21, Optional Пользователь As String = Nothing, Optional Пароль As String = Nothing)
+        _Сервер = Сервер
+        _Порт = Порт
+        ' Without a user name the requests log in anonymously.
+        If Not String.IsNullOrEmpty(Пользователь) Then _credentials = New NetworkCredential(Пользователь, Пароль)
+    End Sub
+
+    ''' <summary>
+    ''' Создает запрос к пути на сервере с адресом и учетными данными соединения
+    ''' </summary>
+    Friend Function GetRequest(path As String) As FtpWebRequest
+        Dim request = DirectCast(WebRequest.Create(New Uri("ftp://" & _Сервер & ":" & _Порт.ToString() & "/" & path.TrimStart("/"c))), FtpWebRequest)
+        If _credentials IsNot Nothing Then request.Credentials = _credentials
+        Return request
+    End Function
+
+    ''' <summary>
+    ''' Читает содержимое каталога на сервере
+    ''' </summary>
+    ''' <param name="Путь">Путь к каталогу на FTP-сервере</param>
+    <EnglishAlias("GetFiles")> _
+    Public Function ПолучитьСписокФайлов(Optional Путь As String = "/") As Массив(Of FTPФайл)
+        Dim request = GetRequest(Путь)
+        request.Method = WebRequestMethods.Ftp.ListDirectoryDetails
+        Dim result As New Массив(Of FTPФайл)()
+        Using response = request.GetResponse(), sr As New IO.StreamReader(response.GetResponseStream())
+            Dim line = sr.ReadLine()
+            Do While line IsNot Nothing
+                If line <> "" Then result.Добавить(New FTPФайл(Me, Путь, line))
+                line = sr.ReadLine()
+            Loop
+        End Using
+        Return result
     End Function
 End Class
