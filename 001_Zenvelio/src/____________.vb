@@ -219,7 +219,7 @@ Public NotInheritable Class Тестирование
       End If
 
       For Each sItm As String In Me._СписокСообщений
-        If Not ТолькоОшибки OrElse Left(sItm, 6) = "ОШИБКА" Then
+        If Not ТолькоОшибки OrElse RegularExpressions.Regex.IsMatch(sItm, "^(\d+: )?ОШИБКА") Then
           sRetVal &= If(sRetVal = "", "", ВнутренниеФункции.NewLineChars()) & vbTab & sItm
         End If
       Next
@@ -242,7 +242,7 @@ Public NotInheritable Class Тестирование
 
         If TypeOf Value Is String Then
           oTextEncodingName = Value
-        ElseIf Value IsNot Nothing AndAlso Value.GetType() Is GetType(КодировкаТекста).GetEnumUnderlyingType() Then
+        ElseIf TypeOf Value Is КодировкаТекста OrElse (Value IsNot Nothing AndAlso Value.GetType() Is GetType(КодировкаТекста).GetEnumUnderlyingType()) Then
           oTextEncodingName = ВнутренниеФункции.GetTextEncodingName(CType(Value, КодировкаТекста))
         ElseIf Value Is Nothing Then
           oTextEncodingName = ВнутренниеФункции.GetTextEncodingName(Zenvelio.Перфолента.КодировкаТекста.Системная)
@@ -553,7 +553,7 @@ Public NotInheritable Class Тестирование
           Me._ФлагОтрицания = False
           Me._ОжиданиеПровалено = False
           Me._ПроверяемоеЗначение = "Интервал времени " & ИмяИнтервала & " в секундах "
-          ПроверитьЛогическоеВыражение(dSeconds < НижняяГраницаВСекундах, "МЕНЬШЕ " & НижняяГраницаВСекундах.ToString)
+          ПроверитьЛогическоеВыражение(dSeconds >= НижняяГраницаВСекундах, "БОЛЬШЕ ИЛИ РАВНО " & НижняяГраницаВСекундах.ToString)
         End If
 
         If Not ВерхняяГраницаВСекундах = -1 Then
@@ -563,7 +563,7 @@ Public NotInheritable Class Тестирование
           Me._ФлагОтрицания = False
           Me._ОжиданиеПровалено = False
           Me._ПроверяемоеЗначение = "Интервал времени " & ИмяИнтервала & " в секундах "
-          ПроверитьЛогическоеВыражение(dSeconds > ВерхняяГраницаВСекундах, "БОЛЬШЕ " & ВерхняяГраницаВСекундах.ToString)
+          ПроверитьЛогическоеВыражение(dSeconds <= ВерхняяГраницаВСекундах, "МЕНЬШЕ ИЛИ РАВНО " & ВерхняяГраницаВСекундах.ToString)
         End If
 
       Else
@@ -988,6 +988,8 @@ Public NotInheritable Class Тестирование
       If Me._ОжиданиеПровалено Then
         Return Me
       End If
+
+      If TypeOf Коллекция Is String Then Return Содержит(CObj(Коллекция))
 
       Dim sExpectedCollecionValues As String = ""
       Dim bIsExpectedValueContainsInCollecion As Boolean = False

@@ -8,7 +8,7 @@ Public Class МенеджерФоновыхЗаданий
     Private Shared m_FoneTasks As New List(Of ФоновоеЗадание)
 
     <EnglishAlias("Execute")>
-    Public Shared Function Выполнить(Метод As [Delegate], Optional Параметры As Массив = Nothing, Optional Ключ As String = Nothing, Optional Наименование As String = Nothing) As ФоновоеЗадание
+    Public Shared Function Выполнить(Метод As [Delegate], Параметры As Массив, Optional Ключ As String = Nothing, Optional Наименование As String = Nothing) As ФоновоеЗадание
         ' The job is already running by the time it is added to the list.
         Dim J As New ФоновоеЗадание(Метод, Параметры, Ключ, Наименование)
         m_FoneTasks.Add(J)
@@ -16,7 +16,7 @@ Public Class МенеджерФоновыхЗаданий
     End Function
 
     <EnglishAlias("Execute")>
-    Public Shared Function Выполнить(Метод As [Delegate], Optional Параметры As Массив(Of Object) = Nothing, Optional Ключ As String = Nothing, Optional Наименование As String = Nothing) As ФоновоеЗадание
+    Public Shared Function Выполнить(Метод As [Delegate], Параметры As Массив(Of Object), Optional Ключ As String = Nothing, Optional Наименование As String = Nothing) As ФоновоеЗадание
         Dim J As New ФоновоеЗадание(Метод, Параметры, Ключ, Наименование)
         m_FoneTasks.Add(J)
         Return J
