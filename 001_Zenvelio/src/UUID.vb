@@ -32,7 +32,7 @@ Public NotInheritable Class УникальныйИдентификатор
     End Function
 
     Public Function CompareTo(ByVal СравниваемыйОбъект) As Integer Implements IComparable.CompareTo
-        Return m_UUID.CompareTo(СравниваемыйОбъект)
+        Return m_UUID.CompareTo(If(TypeOf СравниваемыйОбъект Is УникальныйИдентификатор, СравниваемыйОбъект.Guid(), СравниваемыйОбъект))
     End Function
 
     ''' <summary>

@@ -272,6 +272,7 @@ Public Structure УниТип
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function TryGetAsLong(ByRef Result As Long) As Boolean
+        If IsAnyFloatType(m_Type) Then Return False
         Try
             Result = CLng(Me)
             Return True
@@ -497,7 +498,7 @@ Public Structure УниТип
                 ' Item(Integer, Object) receive the raw value, while Item(Integer, УниТип)
                 ' receives the wrapper itself. The call acts on the object held in m_Object, so
                 ' every copy of this structure sees the change.
-                Dim Method As MethodInfo = m_Type.GetMethod("set_Item", BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase, Nothing, New Type() {GetType(Integer), value.ТипЗнч}, Nothing)
+                Dim Method As MethodInfo = m_Type.GetMethod("set_Item", BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase, Nothing, New Type() {GetType(Integer), If(value.ТипЗнч, GetType(Object))}, Nothing)
                 If Method Is Nothing Then
                     Method = m_Type.GetMethod("set_Item", BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase, Nothing, New Type() {GetType(Integer), GetType(УниТип)}, Nothing)
                     If Method Is Nothing Then
@@ -546,7 +547,7 @@ Public Structure УниТип
             If m_Object Is Nothing Then Throw New Exception("Значение неопределено.")
             Try
                 ' Same order and argument rules as the Integer setter, with a String key.
-                Dim Method As MethodInfo = m_Type.GetMethod("set_Item", BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase, Nothing, New Type() {GetType(String), value.ТипЗнч}, Nothing)
+                Dim Method As MethodInfo = m_Type.GetMethod("set_Item", BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase, Nothing, New Type() {GetType(String), If(value.ТипЗнч, GetType(Object))}, Nothing)
                 If Method Is Nothing Then ' Дифференциация типов
                     Method = m_Type.GetMethod("set_Item", BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase, Nothing, New Type() {GetType(String), GetType(УниТип)}, Nothing)
                     If Method Is Nothing Then ' Дифференциация типов
@@ -679,7 +680,8 @@ Public Structure УниТип
     ''' </summary>
     ''' <returns>Хэш-код для текущего объекта типа.</returns>
     Public Overloads Overrides Function GetHashCode() As Integer
-        Return (ToString & m_Type.ToString).ToUpper(CultureInfo.InvariantCulture).GetHashCode
+        If IsAnyNumericType(m_Type) AndAlso TryGetAsDecimal().HasValue Then Return TryGetAsDecimal().Value.GetHashCode
+        Return (ToString & m_Type?.ToString).ToUpper(CultureInfo.InvariantCulture).GetHashCode
     End Function
 #End Region
 
@@ -797,7 +799,7 @@ Public Structure УниТип
                 Try
                     Return (New УниТип(DirectCast(m_Object, Date).AddSeconds(-d2.Value)))
                 Catch
-                    Throw New Exception("Переполнение в операции сложения.")
+                    Throw New Exception("Переполнение в операции вычитания.")
                 End Try
 
             End If
@@ -1677,11 +1679,12 @@ Public Structure УниТип
     ''' УниТип with the default comparer relies on this.
     ''' </summary>
     Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
-        If Me.Equals(obj) Then
+        Dim v As УниТип = If(TypeOf obj Is УниТип, DirectCast(obj, УниТип), New УниТип(obj))
+        If Me.Equals(v) Then
             Return (0)
-        ElseIf Me.LessThan(CType(obj, УниТип)) Then
+        ElseIf Me.LessThan(v) Then
             Return (-1)
-        ElseIf Me.GreaterThan(CType(obj, УниТип)) Then
+        ElseIf Me.GreaterThan(v) Then
             Return (1)
         Else
             Throw New Exception("Не допустимый аргумент сравнения.")

@@ -77,7 +77,7 @@ Public Class ОписаниеТипов
         ' Without a qualifier a default instance is used, which sets no length limit, digit limit
         ' or sign rule.
         If tp Is GetType(String) Then Return If(Me.КвалификаторыСтроки, New КвалификаторыСтроки)
-        If tp.IsPrimitive Then Return If(Me.КвалификаторыЧисла, New КвалификаторыЧисла)
+        If tp.IsPrimitive OrElse tp Is GetType(Decimal) Then Return If(Me.КвалификаторыЧисла, New КвалификаторыЧисла)
         If tp Is GetType(DateTime) Then Return If(Me.КвалификаторыДаты, New КвалификаторыДаты)
         Return New OtherTypeAdjuster
     End Function
@@ -129,18 +129,18 @@ Public Class ОписаниеТипов
             If types.ТипЗнч Is GetType(String) Then
                 For Each tp As String In DirectCast(types.Значение, String).Split(","c)
                     Try
-                        res.Add(Type.GetType(GetNetTypeFromPerfolentaType(tp)))
+                        res.Add(Type.GetType(GetNetTypeFromPerfolentaType(tp.Trim), True))
                     Catch ex As Exception
                         Throw New Exception("Не удалось найти тип " & tp)
                     End Try
                 Next
-            ElseIf types.ТипЗнч Is GetType(Type) Then
+            ElseIf TypeOf types.Значение Is Type Then
                 res.Add(DirectCast(types.Значение, Type))
             ElseIf types.ТипЗнч Is (GetType(Type())) Then
                 res.AddRange(DirectCast(types.Значение, Type()))
             ElseIf types.ТипЗнч Is GetType(Массив) Then
                 For Each v As УниТип In DirectCast(types.Значение, Массив)
-                    If v.ТипЗнч Is GetType(Type) Then
+                    If TypeOf v.Значение Is Type Then
                         res.Add(DirectCast(v.Значение, Type))
                     ElseIf v.ТипЗнч Is GetType(String) Then
                         Try

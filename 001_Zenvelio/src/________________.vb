@@ -37,7 +37,7 @@ Public Class ПеречислительРяд
 
         ' The limit is evaluated once when the loop starts. Example: 1 to 10 step 3 yields 1,
         ' 4, 7, 10; with НеВключаяИндексПо set, the limit is 9 and it yields 1, 4, 7.
-        For z As Integer = ИндексС To If(НеВключаяИндексПо, ИндексПо - 1, ИндексПо) Step Шаг
+        For z As Integer = ИндексС To If(НеВключаяИндексПо, ИндексПо - Math.Sign(Шаг), ИндексПо) Step Шаг
             If m_Func Is Nothing Then
                 Yield z
             Else
@@ -57,9 +57,9 @@ Public Class ПеречислительРяд
 
     Public ReadOnly Property Count As Integer Implements ICollection(Of Integer).Count
         Get
-            ' Counts indices, not function results. Same example: (10 - 1) \ 3 + 1 = 4, or (9
-            ' - 1) \ 3 + 1 = 3 when excluding. A zero Шаг throws DivideByZeroException.
-            Return (((If(НеВключаяИндексПо, ИндексПо - 1, ИндексПо)) - ИндексС) \ Шаг) + 1
+            ' Counts indices, not function results. Same example: (10 - 1 + 3) \ 3 = 4, or (9
+            ' - 1 + 3) \ 3 = 3 when excluding. A zero Шаг throws DivideByZeroException.
+            Return Math.Max(0, (((If(НеВключаяИндексПо, ИндексПо - Math.Sign(Шаг), ИндексПо)) - ИндексС) + Шаг) \ Шаг)
         End Get
     End Property
 

@@ -33,7 +33,7 @@ Public Class ПеречислительРяд64
 
         ' The limit is evaluated once. Example: 0 to 4 step 2 yields 0, 2, 4, or only 0, 2
         ' when НеВключаяИндексПо is set.
-        For z As Int64 = ИндексС To If(НеВключаяИндексПо, ИндексПо - 1, ИндексПо) Step Шаг
+        For z As Int64 = ИндексС To If(НеВключаяИндексПо, ИндексПо - Math.Sign(Шаг), ИндексПо) Step Шаг
             If m_Func Is Nothing Then
                 Yield z
             Else
@@ -57,7 +57,7 @@ Public Class ПеречислительРяд64
     ''' </summary>
     Public ReadOnly Property Count As Int64
         Get
-            Return ((If(НеВключаяИндексПо, ИндексПо - 1, ИндексПо) - ИндексС) \ Шаг) + 1
+            Return Math.Max(0, ((If(НеВключаяИндексПо, ИндексПо - Math.Sign(Шаг), ИндексПо) - ИндексС) + Шаг) \ Шаг)
         End Get
     End Property
 
@@ -66,7 +66,7 @@ Public Class ПеречислительРяд64
             ' CInt throws OverflowException when the quotient exceeds the Integer range.
             ' Ranges of more than about 2.1 billion items cannot report Count through the
             ' interface.
-            Return CInt((If(НеВключаяИндексПо, ИндексПо - 1, ИндексПо) - ИндексС) \ Шаг) + 1
+            Return CInt(Math.Max(0, ((If(НеВключаяИндексПо, ИндексПо - Math.Sign(Шаг), ИндексПо) - ИндексС) + Шаг) \ Шаг))
         End Get
     End Property
 

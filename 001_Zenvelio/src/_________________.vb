@@ -41,7 +41,7 @@ Partial Public Class ПеречислительРядТ(Of Т)
 
     Private Iterator Function GetEnumeratorImpl() As IEnumerator(Of Т)
 
-        For z As Integer = ИндексС To If(НеВключаяИндексПо, ИндексПо - 1, ИндексПо) Step Шаг
+        For z As Integer = ИндексС To If(НеВключаяИндексПо, ИндексПо - Math.Sign(Шаг), ИндексПо) Step Шаг
             Yield m_Func(z)
         Next
 
@@ -60,8 +60,8 @@ Partial Public Class ПеречислительРядТ(Of Т)
     Public ReadOnly Property Count As Integer Implements ICollection(Of Т).Count
         Get
             ' Шаг is never zero here, so the division cannot fail. Example: 0 to 9 step 2
-            ' gives 9 \ 2 + 1 = 5.
-            Return (((If(НеВключаяИндексПо, ИндексПо - 1, ИндексПо)) - ИндексС) \ Шаг) + 1
+            ' gives (9 + 2) \ 2 = 5.
+            Return Math.Max(0, (((If(НеВключаяИндексПо, ИндексПо - Math.Sign(Шаг), ИндексПо)) - ИндексС) + Шаг) \ Шаг)
         End Get
     End Property
 

@@ -18,4 +18,14 @@ End Class
 <PerfolentaType, EnglishAlias("Array")>
 Public Class Массив
     Inherits Массив(Of Object)
+
+    ''' <summary>
+    ''' Перечисляет значения как УниТип (For Each v As УниТип In Массив).
+    ''' </summary>
+    Public Shadows Iterator Function GetEnumerator() As IEnumerator(Of УниТип)
+        For Each Значение As Object In DirectCast(Me, List(Of Object))
+            Yield If(TypeOf Значение Is УниТип, DirectCast(Значение, УниТип), New УниТип(Значение))
+        Next
+    End Function
+
 End Class
