@@ -87,7 +87,7 @@ Public Class ФС
 		' The source file name is then appended, e.g. "C:\out\" and "C:\in\a.txt" give
 		' "C:\out\a.txt".
 		If( Directory.Exists(ОбычныйПутьКПриемнику) OrElse 
-		    ОбычныйПутьКПриемнику.Chars(ОбычныйПутьКПриемнику.Length-1) = IO.Path.DirectorySeparatorChar ) Then
+		    ОбычныйПутьКПриемнику.EndsWith(IO.Path.DirectorySeparatorChar) ) Then
 			' Получили путь к каталогу, построим путь к файлу
 			ОбычныйПутьКПриемнику = IO.Path.Combine( ОбычныйПутьКПриемнику, IO.Path.GetFileName(ОбычныйПутьКИсточнику) )
  		End If
@@ -179,7 +179,7 @@ Public Class ФС
 		' Same folder-destination rule as in КопироватьФайл: "D:\dst" existing as a folder and
 		' source "a.txt" give "D:\dst\a.txt".
 		If( Directory.Exists(ОбычныйПутьКПриемнику) OrElse 
-		    ОбычныйПутьКПриемнику.Chars(ОбычныйПутьКПриемнику.Length-1) = IO.Path.DirectorySeparatorChar ) Then
+		    ОбычныйПутьКПриемнику.EndsWith(IO.Path.DirectorySeparatorChar) ) Then
 			' Получили путь к каталогу, построим путь к файлу
 			ОбычныйПутьКПриемнику = IO.Path.Combine( ОбычныйПутьКПриемнику, IO.Path.GetFileName(ОбычныйПутьКИсточнику) )
 		End If
@@ -538,6 +538,11 @@ Public Class ФС
 								subDirs = IO.Directory.GetDirectories(kDir)
 								For i As Integer = subDirs.Length - 1 To 0 Step -1
 									dirsToScan.Push( subDirs(i) )
+								Next
+							ElseIf( ВыбиратьКаталогиТоже ) Then
+								' Без рекурсии вложенные каталоги берутся только из данного каталога
+								For Each sd As String In IO.Directory.GetDirectories(kDir)
+									res.Add( New Файл(New DirectoryInfo(sd)) )
 								Next
 							End If
 
@@ -1200,7 +1205,7 @@ Public Class ФС
 		' Trailing whitespace is trimmed before the test. "" gives just the separator, "/tmp"
 		' gives "/tmp/", and "/tmp/" stays the same.
 		Dim ДобавляемыйРазделитель As String = System.IO.Path.DirectorySeparatorChar.ToString()
-		ПутьККаталогу = ПутьККаталогу.TrimEnd()
+		ПутьККаталогу = ПутьККаталогу?.TrimEnd()
 		If( ПутьККаталогу Is Nothing OrElse ПутьККаталогу =  "" ) Then
 			Return ДобавляемыйРазделитель
 		End If
