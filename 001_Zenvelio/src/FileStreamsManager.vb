@@ -35,9 +35,9 @@ Public Class МенеджерФайловыхПотоков
 
     <EnglishAliasAttribute("OpenForAppend")>
     Public Shared Function ОткрытьДляДописывания(ПолноеИмяФайла As String) As ФайловыйПоток
-        ' Appending still opens the file for both reading and writing. The buffer size cannot be
-        ' chosen here and is always 4096 bytes.
-        Return New ФайловыйПоток(ПолноеИмяФайла, РежимОткрытияФайла.Дописать, ДоступКФайлу.ЧтениеИЗапись, 4096)
+        ' Appending opens the file for writing only (FileStream refuses Append with reading). The
+        ' buffer size cannot be chosen here and is always 4096 bytes.
+        Return New ФайловыйПоток(ПолноеИмяФайла, РежимОткрытияФайла.Дописать, ДоступКФайлу.Запись, 4096)
     End Function
 
     ''' <summary>

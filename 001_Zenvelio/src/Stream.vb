@@ -238,6 +238,14 @@ Public Class Поток
         _UnderlyingStream.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' Stream.Close (also from a StreamReader or StreamWriter) closes the wrapped stream too.
+    ''' </summary>
+    Public Overrides Sub Close()
+        _UnderlyingStream.Close()
+        MyBase.Close()
+    End Sub
+
     ''' <exclude /> 
     Public Overrides Sub Flush()
         TestReadOnly()
@@ -309,9 +317,9 @@ Public Class ПотокВПамяти
 
     Public Sub New(МассивБайтов() As Byte, Optional НачальнаяПозиция As Integer = 0, Optional Количество As Integer = -1,
                    Optional ДоступенДляЗаписи As Boolean = False)
-        ' A negative Количество is replaced by the whole array length, so a 10-byte array gives a
-        ' count of 10. ДоступенДляЗаписи defaults to False, which makes the stream read-only.
-        MyBase.New(МассивБайтов, НачальнаяПозиция, If(Количество < 0, МассивБайтов.Length, Количество), ДоступенДляЗаписи)
+        ' A negative Количество takes the rest of the array, so a 10-byte array from position 2
+        ' gives a count of 8. ДоступенДляЗаписи defaults to False, which makes the stream read-only.
+        MyBase.New(МассивБайтов, НачальнаяПозиция, If(Количество < 0, МассивБайтов.Length - НачальнаяПозиция, Количество), ДоступенДляЗаписи)
     End Sub
 
 #Region "Свойства"
@@ -478,10 +486,12 @@ Public Class ПотокВПамяти
             ' position 0 a single Read fills the whole copy.
             Read(data, 0, data.Length)
         Else
-            ' GetBuffer returns the backing array itself, which can be longer than Length. With a
+            ' TryGetBuffer gives the backing array itself, which can be longer than Length. With a
             ' capacity of 256 and a Length of 100, ToArray trims the result to 100 bytes. When the
-            ' two match, the result shares the array with no copy.
-            data = GetBuffer()
+            ' two match, the result shares the array with no copy. A stream over an existing array
+            ' hides its buffer, and then ToArray copies it.
+            Dim seg As ArraySegment(Of Byte)
+            data = If(TryGetBuffer(seg), seg.Array, ToArray())
             If data.Length <> Length Then data = ToArray()
         End If
         ' The bytes are gathered before closing because Read throws once the stream is closed.
