@@ -93,6 +93,19 @@ Public Class ТабличныйДокумент
             End If
         End Set
     End Property
+    ''' <summary>
+    ''' Only kept for ИЗаписатьВПоток: the workbook's XML parts are always written in UTF-8.
+    ''' </summary>
+    Dim _КодировкаТекста As Object = "UTF-8"
+    <EnglishAlias("TextEncoding")>
+    Public Property КодировкаТекста() As Object Implements ИЗаписатьВПоток.КодировкаТекста
+        Get
+            Return _КодировкаТекста
+        End Get
+        Set(ByVal value As Object)
+            _КодировкаТекста = value
+        End Set
+    End Property
     Dim _ТолькоПросмотр As Boolean
     <EnglishAlias("ReadOnly")>
     Public Property ТолькоПросмотр() As Boolean
@@ -263,6 +276,9 @@ Public Class ТабличныйДокумент
         Dim result As String
         Dim rc1 As RC = GetRC(ИмяЯчейки1)
         Dim rc2 As RC = GetRC(ИмяЯчейки2)
+        ' GetRC gives Nothing for A1 names, so those are turned into numbers here.
+        If rc1 Is Nothing Then rc1 = New RC : SLDocument.WhatIsRowColumnIndex(ИмяЯчейки1, rc1.R, rc1.C)
+        If rc2 Is Nothing Then rc2 = New RC : SLDocument.WhatIsRowColumnIndex(ИмяЯчейки2, rc2.R, rc2.C)
         If ВФорматеRC Then
             result = "R" & rc1.R.ToString & "C" & rc1.C.ToString & ":R" & rc2.R.ToString & "C" & rc2.C.ToString
         Else
@@ -779,7 +795,7 @@ Public Class ТабличныйДокумент
         End If
     End Sub
     <EnglishAlias("WriteToMemoryStream")>
-    Public Function ЗаписатьВПотокВПамяти() As ПотокВПамяти
+    Public Function ЗаписатьВПотокВПамяти() As ПотокВПамяти Implements ИЗаписатьВПоток.ЗаписатьВПотокВПамяти
         Dim st As New ПотокВПамяти
         m_Doc.SaveAs(st)
         ' Rewound so the caller can read the workbook from the first byte.

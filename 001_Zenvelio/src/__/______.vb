@@ -80,7 +80,8 @@ Namespace БД
                 ' Every stored parameter is sent with an @ prefix, even if the text never uses it.
                 ' The query text must therefore refer to key Name as @Name.
                 param.ParameterName = "@" & item.Ключ.ToString
-                param.Value = item.Значение
+                ' Nothing goes as DBNull.Value: Npgsql and SqlClient refuse a null Value.
+                param.Value = If(item.Значение, DBNull.Value)
                 _command.Parameters.Add(param)
             Next
 

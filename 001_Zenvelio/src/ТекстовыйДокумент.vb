@@ -1,0 +1,6 @@
+''' <summary>
+''' Текстовый документ.
+''' </summary>
+<PerfolentaType, EnglishAlias("TextDocument")>
+Public Class ТекстовыйДокумент
+End Class
