@@ -146,7 +146,7 @@ Public Class МетаданныеМедиафайла
 	''' <summary> Returns all error descriptions.
 	''' </summary>
 	Public Function ВыбратьОшибки() As string()
-		If m_File Is Nothing Then Return New String() {}
+		If m_File Is Nothing OrElse m_File.CorruptionReasons Is Nothing Then Return New String() {}
 		Return m_File.CorruptionReasons.ToArray()
 	End Function
 
@@ -238,7 +238,7 @@ Public Class МетаданныеМедиафайла
 			' after the colon empty.
 			If m_Value IsNot Nothing AndAlso m_Value.GetType().IsArray Then
 				For Each item As Object In DirectCast(m_Value, IEnumerable)
-					s1 = s1 & If(s1 = "", "", "; ") & item.ToString()
+					s1 = s1 & If(s1 = "", "", "; ") & Convert.ToString(item)
 				Next
 			Else
 				s1 = If(m_Value Is Nothing, "", m_Value.ToString())
@@ -256,7 +256,7 @@ Public Class МетаданныеМедиафайла
 			
 			If m_Value IsNot Nothing AndAlso m_Value.GetType().IsArray Then
 				For Each item As Object In DirectCast(m_Value, IEnumerable)
-					s1 = s1 & If(s1 = "", "", "; ") & item.ToString()
+					s1 = s1 & If(s1 = "", "", "; ") & Convert.ToString(item)
 				Next
 			Else
 				s1 = If(m_Value Is Nothing, "", m_Value.ToString())

@@ -94,6 +94,72 @@ Public Class Issue5_GraphicsTests
         Return К
     End Function
 
+    ''' <summary>A JPEG from GDI+ with an Exif APP1 segment whose SubIFD holds the digitized date.</summary>
+    Private Shared Function JpegСДатой(Дата As String) As String
+        Dim tiff As New List(Of Byte)(System.Text.Encoding.ASCII.GetBytes("MM"))
+        tiff.AddRange({0, 42, 0, 0, 0, 8, 0, 1, &H87, &H69, 0, 4, 0, 0, 0, 1, 0, 0, 0, 26, 0, 0, 0, 0})
+        tiff.AddRange({0, 1, &H90, 4, 0, 2, 0, 0, 0, 20, 0, 0, 0, 44, 0, 0, 0, 0})
+        tiff.AddRange(System.Text.Encoding.ASCII.GetBytes(Дата & vbNullChar))
+        Dim jpeg As Byte()
+        Using b As New Bitmap(4, 3), m As New MemoryStream()
+            b.Save(m, Imaging.ImageFormat.Jpeg)
+            jpeg = m.ToArray()
+        End Using
+        Dim app1 As New List(Of Byte)({&HFF, &HD8, &HFF, &HE1, 0, CByte(tiff.Count + 8)})
+        app1.AddRange(System.Text.Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar))
+        app1.AddRange(tiff)
+        app1.AddRange(jpeg.Skip(2))
+        Return ВременныйФайл(".jpg", app1.ToArray())
+    End Function
+
+    <Fact>
+    Sub C4_МетаданныеКартинки()
+        Dim м As New МетаданныеКартинки(JpegСДатой("2020:01:02 03:04:05"))
+        Assert.Equal(New Date(2020, 1, 2, 3, 4, 5), м.ПолучитьДатуСозданияКартинки())
+        Assert.Equal("2020:01:02 03:04:05", м.ПолучитьЭлемент("Date/Time Digitized").Описание)
+        Assert.Equal("Date/Time Digitized", м.ПолучитьЭлементПоТипу(&H9004, "Exif SubIFD").Имя)
+        Assert.Contains(м.ВыбратьЭлементы(), Function(э) э.ВСтроку() = "[JPEG] Image Height: 3 pixels")
+        Assert.Empty(м.ВыбратьОшибки())
+        Assert.Null(м.ПолучитьЭлемент("Image Height", "PNG-IHDR"))
+        Dim Ошибка = Assert.Throws(Of Exception)(Function() New МетаданныеКартинки(Path.Combine(Path.GetTempPath(), "нет_такого.png")))
+        Assert.StartsWith("Не удалось получить метаданные.", Ошибка.Message)
+    End Sub
+
+    ''' <summary>A WAV file of 8000 zero samples, 8 kHz mono 8 bit (one second).</summary>
+    Private Shared Function Wav() As String
+        Using m As New MemoryStream(), w As New BinaryWriter(m)
+            w.Write(System.Text.Encoding.ASCII.GetBytes("RIFF")) : w.Write(36 + 8000) : w.Write(System.Text.Encoding.ASCII.GetBytes("WAVEfmt "))
+            w.Write(16) : w.Write(1S) : w.Write(1S) : w.Write(8000) : w.Write(8000) : w.Write(1S) : w.Write(8S)
+            w.Write(System.Text.Encoding.ASCII.GetBytes("data")) : w.Write(8000) : w.Write(New Byte(7999) {})
+            Return ВременныйФайл(".wav", m.ToArray())
+        End Using
+    End Function
+
+    <Fact>
+    Sub C5_МетаданныеМедиафайла()
+        Dim Путь As String = Wav()
+        Dim м As New МетаданныеМедиафайла(Путь)
+        Assert.True(м.ВозможнаЗапись)
+        м.Tag.Title = "Привет"
+        м.Tag.Performers = {"А", "Б"}
+        м.Записать()
+        м = New МетаданныеМедиафайла(Путь)
+        Dim Строки As String() = м.ВыбратьЭлементы().Select(Function(э) э.ВСтроку()).ToArray()
+        Assert.Contains("[File] MimeType: taglib/wav", Строки)
+        Assert.Contains("[Tag] Title: Привет", Строки)
+        Assert.Contains("[Tag] Performers: А; Б", Строки)
+        Assert.Contains("[Tag] PerformersRole: ", Строки) ' roles not set are Nothing
+        Assert.Contains("[Properties] AudioSampleRate: 8000", Строки)
+        Assert.Empty(м.ВыбратьОшибки())
+        Assert.Equal(Date.MinValue, м.ПолучитьДатуСозданияКартинки())
+        ' A photo: the date is written into the picture's tags and read back.
+        Dim Фото As String = JpegСДатой("2020:01:02 03:04:05")
+        м = New МетаданныеМедиафайла(Фото)
+        DirectCast(м.Tag, TagLib.Image.ImageTag).DateTime = New Date(2021, 5, 6, 7, 8, 9)
+        м.Записать()
+        Assert.Equal(New Date(2021, 5, 6, 7, 8, 9), New МетаданныеМедиафайла(Фото).ПолучитьДатуСозданияКартинки())
+    End Sub
+
     <Fact>
     Sub C3_Картинка()
         Using К As Картинка = Залитая(3, 2, Color.FromArgb(10, 20, 30))
