@@ -294,27 +294,35 @@ Public Class Речь
         End Sub
 
         Public Sub RemoveLexicon(uri As Uri)
+            m_Synthesizer.RemoveLexicon(uri)
         End Sub
 
         Public Sub AddLexicon(uri As Uri, mediaType As String)
+            m_Synthesizer.AddLexicon(uri, mediaType)
         End Sub
 
         Public Sub SetOutputToNull()
+            m_Synthesizer.SetOutputToNull()
         End Sub
 
         Public Sub SetOutputToWaveFile(path As String)
+            m_Synthesizer.SetOutputToWaveFile(path)
         End Sub
 
         Public Sub SetOutputToWaveFile(path As String, formatInfo As SpeechAudioFormatInfo)
+            m_Synthesizer.SetOutputToWaveFile(path, formatInfo)
         End Sub
 
         Public Sub SetOutputToAudioStream(audioDestination As Stream, formatInfo As SpeechAudioFormatInfo)
+            m_Synthesizer.SetOutputToAudioStream(audioDestination, formatInfo)
         End Sub
 
         Public Sub SetOutputToWaveStream(audioDestination As Stream)
+            m_Synthesizer.SetOutputToWaveStream(audioDestination)
         End Sub
 
         Public Sub SetOutputToDefaultAudioDevice()
+            m_Synthesizer.SetOutputToDefaultAudioDevice()
         End Sub
 
         ''' <summary>
@@ -347,13 +355,13 @@ Public Class Речь
 
         <EnglishAlias("GetInstalledVoices")>
         Public Function ПолучитьУстановленныеГолоса() As ReadOnlyCollection(Of InstalledVoice)
-            Return Nothing
+            Return m_Synthesizer.GetInstalledVoices()
         End Function
 
 
         <EnglishAlias("GetInstalledVoices")>
         Public Function ПолучитьУстановленныеГолоса(culture As Globalization.CultureInfo) As ReadOnlyCollection(Of InstalledVoice)
-            Return Nothing
+            Return m_Synthesizer.GetInstalledVoices(culture)
         End Function
 
         Private disposedValue As Boolean ' Для определения избыточных вызовов

@@ -160,6 +160,80 @@ Public Class Issue5_GraphicsTests
         Assert.Equal(New Date(2021, 5, 6, 7, 8, 9), New МетаданныеМедиафайла(Фото).ПолучитьДатуСозданияКартинки())
     End Sub
 
+    Private Shared Sub Дождаться(т As Речь.Текст)
+        Dim Срок As Date = Date.Now.AddSeconds(30)
+        While Not т.Завершен AndAlso Date.Now < Срок
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(т.Завершен)
+    End Sub
+
+    <Fact>
+    Sub C6_Речь()
+        Using с As New Речь.Синтезатор()
+            Assert.Contains("Russian", с.ПолучитьИменаГолосов())
+            Assert.Equal({"Russian"}, с.ПолучитьИменаГолосов("ru_RU"))
+            с.ВыбратьГолос("Russian")
+            Assert.Equal("ru", с.Голос.Культура.Name)
+            Dim Путь As String = Path.Combine(Path.GetTempPath(), "issue5_" & Guid.NewGuid().ToString("N") & ".wav")
+            с.SetOutputToWaveFile(Путь)
+            с.Произнести("Привет, мир", True)
+            с.SetOutputToNull()
+            Dim w As Byte() = File.ReadAllBytes(Путь)
+            Assert.Equal("RIFF", System.Text.Encoding.ASCII.GetString(w, 0, 4))
+            Assert.True(w.Length > 10000)
+            Assert.Equal(w.Length - 44, BitConverter.ToInt32(w, 40))
+            ' SSML and a built prompt, spoken without waiting, into a WAV stream.
+            Dim m As New MemoryStream()
+            с.ВыбратьГолосПоПризнакам(Речь.ПолГолоса.Мужской, Речь.ВозрастГолоса.НеВыбран, 1, "en_US")
+            с.SetOutputToWaveStream(m)
+            с.ПроизнестиSSML("<speak version='1.0' xmlns='http://www.w3.org/2001/10/synthesis' xml:lang='en-US'>Hello</speak>", True)
+            Dim После As Long = m.Length
+            Dim pb As New System.Speech.Synthesis.PromptBuilder()
+            pb.AppendText("world")
+            Дождаться(с.Произнести(pb))
+            Assert.True(После > 1000 AndAlso m.Length > После)
+            ' Pause holds the queue, cancel drops the prompt, resume frees the synthesizer.
+            с.Пауза()
+            Dim т As Речь.Текст = с.Произнести("one two three")
+            Assert.Equal(Речь.СостояниеСинтезатора.Пауза, с.Состояние)
+            с.Отменить(т)
+            с.Продолжить()
+            Дождаться(т)
+            Assert.Equal(Речь.СостояниеСинтезатора.Готов, с.Состояние)
+            Assert.Equal(m.Length, BitConverter.ToInt32(m.ToArray(), 4) + 8)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub C6_Речь_ФорматыИСловарь()
+        Using с As New Речь.Синтезатор()
+            Assert.ThrowsAny(Of ArgumentException)(Sub() с.ВыбратьГолос("Нет такого голоса"))
+            ' Raw PCM in the asked format: 8 kHz, 8 bit, stereo is 16000 bytes a second, two equal channels.
+            Dim Сырой As New MemoryStream()
+            с.SetOutputToAudioStream(Сырой, New System.Speech.AudioFormat.SpeechAudioFormatInfo(8000, System.Speech.AudioFormat.AudioBitsPerSample.Eight, System.Speech.AudioFormat.AudioChannel.Stereo))
+            с.Произнести("test", True)
+            Dim б As Byte() = Сырой.ToArray()
+            Assert.True(б.Length > 2000 AndAlso б.Length Mod 2 = 0)
+            Assert.NotEqual("RIFF", System.Text.Encoding.ASCII.GetString(б, 0, 4))
+            Assert.True(Enumerable.Range(0, б.Length \ 2).All(Function(i) б(2 * i) = б(2 * i + 1)))
+            ' A lexicon alias is spoken instead of its word until the lexicon is removed.
+            Dim Лексикон As String = ВременныйФайл(".pls", System.Text.Encoding.UTF8.GetBytes("<lexicon version='1.0' xmlns='http://www.w3.org/2005/01/pronunciation-lexicon' alphabet='ipa' xml:lang='en-US'><lexeme><grapheme>zq</grapheme><alias>a much longer phrase to say</alias></lexeme></lexicon>"))
+            Dim Длина = Function() As Long
+                            Сырой.SetLength(0)
+                            с.Произнести("zq", True)
+                            Return Сырой.Length
+                        End Function
+            Dim Без As Long = Длина()
+            с.AddLexicon(New Uri(Лексикон), "application/pls+xml")
+            Dim СоСловарём As Long = Длина()
+            с.RemoveLexicon(New Uri(Лексикон))
+            Assert.True(СоСловарём > 2 * Без)
+            Assert.Equal(Без, Длина())
+            Assert.NotEmpty(с.ПолучитьУстановленныеГолоса(New Globalization.CultureInfo("de-DE")))
+        End Using
+    End Sub
+
     <Fact>
     Sub C3_Картинка()
         Using К As Картинка = Залитая(3, 2, Color.FromArgb(10, 20, 30))
