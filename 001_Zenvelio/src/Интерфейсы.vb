@@ -50,13 +50,3 @@ Public Enum ДопустимыйЗнак
     <EnglishAlias("Nonnegative")>
     Неотрицательный = 1
 End Enum
-
-<PerfolentaType, EnglishAlias("FileAccess")>
-Public Enum ДоступКФайлу
-    <EnglishAlias("Read")>
-    Чтение = 1
-    <EnglishAlias("Write")>
-    Запись = 2
-    <EnglishAlias("ReadWrite")>
-    ЧтениеИЗапись = 3
-End Enum
