@@ -183,11 +183,11 @@
     ''' <summary>
     ''' Разделение объекта по диагонали снизу слева вправо вверх
     ''' </summary>
-    <EnglishAlias("SizeNWSE")> Public Shared ReadOnly Property РазмерСнизуСлеваВправоВверх() As Курсор
+    <EnglishAlias("SizeNESW")> Public Shared ReadOnly Property РазмерСнизуСлеваВправоВверх() As Курсор
         Get
-            ' Maps to SizeNWSE, the resize cursor for the diagonal from the top-left corner to the
-            ' bottom-right one.
-            Return New Курсор(System.Windows.Forms.Cursors.SizeNWSE)
+            ' Maps to SizeNESW, the resize cursor for the diagonal from the bottom-left corner to
+            ' the top-right one.
+            Return New Курсор(System.Windows.Forms.Cursors.SizeNESW)
         End Get
     End Property
 
@@ -203,11 +203,11 @@
     ''' <summary>
     ''' Разделение объекта по диагонали сверху слева вправо вниз
     ''' </summary>
-    <EnglishAlias("SizeNESW")> Public Shared ReadOnly Property РазмерСверхуСлеваВправоВниз() As Курсор
+    <EnglishAlias("SizeNWSE")> Public Shared ReadOnly Property РазмерСверхуСлеваВправоВниз() As Курсор
         Get
-            ' Maps to SizeNESW, the resize cursor for the diagonal from the top-right corner to
-            ' the bottom-left one.
-            Return New Курсор(System.Windows.Forms.Cursors.SizeNESW)
+            ' Maps to SizeNWSE, the resize cursor for the diagonal from the top-left corner to the
+            ' bottom-right one.
+            Return New Курсор(System.Windows.Forms.Cursors.SizeNWSE)
         End Get
     End Property
 

@@ -72,10 +72,11 @@ Public MustInherit Class ОбычноеПриложение
             End If
         End If
 
-        ' Clearing both references lets Старт be called again. After this the shared status and
-        ' message methods throw.
+        ' Clearing the references lets Старт be called again with fresh command bars. After this
+        ' the shared status and message methods throw.
         m_MainWindow = Nothing
         m_SharedMainWindow = Nothing
+        m_ToolsPanels = Nothing
     End Sub
 
     ''' <summary>

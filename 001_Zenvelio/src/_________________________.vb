@@ -12,7 +12,7 @@ Public Class ТестерРегулярныхВыражений
         End Get
         Set(value As String)
             ' The window is created on first use, so scripts can set values before opening it.
-            If MainForm Is Nothing Then
+            If MainForm Is Nothing OrElse MainForm.IsDisposed Then
                 MainForm = New RegexTester.RegexTester
             End If
             MainForm.Expression = value
@@ -24,7 +24,7 @@ Public Class ТестерРегулярныхВыражений
             Return MainForm?.TextForSearch
         End Get
         Set(value As String)
-            If MainForm Is Nothing Then
+            If MainForm Is Nothing OrElse MainForm.IsDisposed Then
                 MainForm = New RegexTester.RegexTester
             End If
             MainForm.TextForSearch = value
@@ -32,7 +32,8 @@ Public Class ТестерРегулярныхВыражений
     End Property
     <EnglishAlias("Open")>
     Public Sub Открыть()
-        If MainForm Is Nothing Then
+        ' Closing the modeless window disposes it, so the next use builds a new one.
+        If MainForm Is Nothing OrElse MainForm.IsDisposed Then
             MainForm = New RegexTester.RegexTester
         End If
         MainForm.Show()
@@ -40,7 +41,7 @@ Public Class ТестерРегулярныхВыражений
 
     <EnglishAlias("DoModal")>
     Public Function ОткрытьМодально() As String
-        If MainForm Is Nothing Then
+        If MainForm Is Nothing OrElse MainForm.IsDisposed Then
             MainForm = New RegexTester.RegexTester
         End If
         ' A form closed after ShowDialog is hidden, not disposed, so Expression can still be read

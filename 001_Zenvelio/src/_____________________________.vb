@@ -34,7 +34,7 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
         ' настройка стилей
         vsToolStripExtender1.DefaultRenderer = _toolStripProfessionalRenderer
         ' Nothing as sender skips the confirmation prompt and applies the Начальный style, so the
-        ' window always starts in DockingMdi with the VS2005 theme.
+        ' window always starts in DockingMdi (DockingWindow under Mono) with the VS2005 theme.
         SetAppStyle(Nothing, Nothing)
     End Sub
 
@@ -138,6 +138,9 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
         End If
 
 
+        ' A focused box inside a dock pane or a docked content is reached through their own
+        ' ActiveControl, as the window's ActiveControl is the outer container.
+        Do While TypeOf currentControl Is ContainerControl : currentControl = CType(currentControl, ContainerControl).ActiveControl : Loop
         If currentControl IsNot Nothing Then
             If TypeOf (currentControl) Is RichTextBox Then
                 Dim actualControl As RichTextBox = CType(currentControl, RichTextBox)
@@ -165,6 +168,7 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
             currentControl = Me.ActiveControl
         End If
 
+        Do While TypeOf currentControl Is ContainerControl : currentControl = CType(currentControl, ContainerControl).ActiveControl : Loop
         If currentControl IsNot Nothing Then
             If TypeOf (currentControl) Is RichTextBox Then
                 Dim actualControl As RichTextBox = CType(currentControl, RichTextBox)
@@ -190,21 +194,22 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
             currentControl = Me.ActiveControl
         End If
 
+        Do While TypeOf currentControl Is ContainerControl : currentControl = CType(currentControl, ContainerControl).ActiveControl : Loop
         If currentControl IsNot Nothing Then
             If TypeOf (currentControl) Is RichTextBox Then
                 Dim actualControl As RichTextBox = CType(currentControl, RichTextBox)
                 Dim cntData As IDataObject = Clipboard.GetDataObject
                 ' Clipboard content without a text format is ignored.
-                If cntData.GetDataPresent(DataFormats.Text) Then
+                If cntData.GetDataPresent(DataFormats.UnicodeText) Then
                     ' Replaces the selection, or inserts at the caret when nothing is selected.
-                    actualControl.SelectedText = cntData.GetData(DataFormats.Text).ToString
+                    actualControl.SelectedText = cntData.GetData(DataFormats.UnicodeText).ToString
                 End If
 
             ElseIf TypeOf (currentControl) Is TextBox Then
                 Dim actualControl As TextBox = CType(currentControl, TextBox)
                 Dim cntData As IDataObject = Clipboard.GetDataObject
-                If cntData.GetDataPresent(DataFormats.Text) Then
-                    actualControl.SelectedText = cntData.GetData(DataFormats.Text).ToString
+                If cntData.GetDataPresent(DataFormats.UnicodeText) Then
+                    actualControl.SelectedText = cntData.GetData(DataFormats.UnicodeText).ToString
                 End If
 
             End If
@@ -224,6 +229,7 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
             currentControl = Me.ActiveControl
         End If
 
+        Do While TypeOf currentControl Is ContainerControl : currentControl = CType(currentControl, ContainerControl).ActiveControl : Loop
         If currentControl IsNot Nothing Then
             If TypeOf (currentControl) Is RichTextBox Then
                 CType(currentControl, RichTextBox).SelectAll()
@@ -307,12 +313,15 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
         ' above requires.
         CloseAllContents()
 
+        ' DockingMdi makes documents MDI children that only Windows can clip into the dock panel;
+        ' under Mono showing them throws, so the docking styles use DockingWindow there.
+        Dim ДокументыВПанели = If(Type.GetType("Mono.Runtime") Is Nothing, DocumentStyle.DockingMdi, DocumentStyle.DockingWindow)
         If sender Is СтильНачальныйToolStripMenuItem Then
-            MainDockPanel.DocumentStyle = DocumentStyle.DockingMdi
+            MainDockPanel.DocumentStyle = ДокументыВПанели
             MainDockPanel.Theme = VS2005Theme1
             EnableVSRenderer(VisualStudioToolStripExtender.VsVersion.Vs2005, VS2005Theme1)
         ElseIf sender Is СтильПростойToolStripMenuItem Then
-            MainDockPanel.DocumentStyle = DocumentStyle.DockingMdi
+            MainDockPanel.DocumentStyle = ДокументыВПанели
             MainDockPanel.Theme = VS2003Theme1
             EnableVSRenderer(VisualStudioToolStripExtender.VsVersion.Vs2003, VS2003Theme1)
         ElseIf sender Is СтильСистемныйToolStripMenuItem Then
