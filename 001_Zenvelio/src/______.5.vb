@@ -680,7 +680,8 @@ Public Structure УниТип
     ''' </summary>
     ''' <returns>Хэш-код для текущего объекта типа.</returns>
     Public Overloads Overrides Function GetHashCode() As Integer
-        If IsAnyNumericType(m_Type) AndAlso TryGetAsDecimal().HasValue Then Return TryGetAsDecimal().Value.GetHashCode
+        Dim d As Decimal? = If(IsAnyNumericType(m_Type), TryGetAsDecimal(), Nothing)
+        If d.HasValue Then Return d.Value.GetHashCode
         Return (ToString & m_Type?.ToString).ToUpper(CultureInfo.InvariantCulture).GetHashCode
     End Function
 #End Region
