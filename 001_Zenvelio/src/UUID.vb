@@ -96,4 +96,12 @@ Public NotInheritable Class УникальныйИдентификатор
     Public Overloads Function Equals(ByVal ДругойОбъект As УникальныйИдентификатор) As Boolean Implements System.IEquatable(Of УникальныйИдентификатор).Equals
         Return m_UUID.Equals(ДругойОбъект)
     End Function
+
+    Public Overrides Function Equals(ByVal ДругойОбъект As Object) As Boolean
+        Return TypeOf ДругойОбъект Is УникальныйИдентификатор AndAlso Equals(DirectCast(ДругойОбъект, УникальныйИдентификатор))
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return m_UUID.GetHashCode()
+    End Function
 End Class

@@ -266,18 +266,13 @@ Public Class ЧтениеJSON
     <EnglishAlias("Skip")>
     Public Function Пропустить() As Boolean
         TestOpening()
-        ' On a container start, reads to the first end token of any kind, then one token
-        ' further.
-        If _reader.TokenType = JsonToken.StartArray OrElse _reader.TokenType = JsonToken.StartObject OrElse _reader.TokenType = JsonToken.StartConstructor Then
-            Do While _reader.Read()
-                If _reader.TokenType = JsonToken.EndArray OrElse _reader.TokenType = JsonToken.EndObject OrElse _reader.TokenType = JsonToken.EndConstructor Then
-                    Return _reader.Read()
-                End If
-            Loop
-            Return True
+        ' On a container start or a property name, skips the whole value with the ones nested in
+        ' it, then reads one token further.
+        If _reader.TokenType = JsonToken.StartArray OrElse _reader.TokenType = JsonToken.StartObject OrElse _reader.TokenType = JsonToken.StartConstructor OrElse _reader.TokenType = JsonToken.PropertyName Then
+            _reader.Skip()
+            Return _reader.Read()
         End If
-        ' Otherwise reads two tokens: from a property name, this moves past the name and a
-        ' scalar value. Returns False when input ends.
+        ' Otherwise reads two tokens. Returns False when input ends.
         If _reader.Read() Then
             Return _reader.Read()
         Else

@@ -172,11 +172,11 @@ Public NotInheritable Class Структура(Of ТЗначение)
     End Function
     <EnglishAlias("ContainsValue")>
     Public Function СодержитЗначение(Значение As ТЗначение) As Boolean
-        ' Each stored value is compared with its own Equals. The lock only keeps out other locked
-        ' operations of this class, not writers.
+        ' Each stored value is compared with its own Equals; an empty value equals only Nothing. The
+        ' lock only keeps out other locked operations of this class, not writers.
         SyncLock m_Lock
             For Each pair In m_Dict
-                If pair.Value.Equals(Значение) Then Return True
+                If Object.Equals(pair.Value, Значение) Then Return True
             Next
         End SyncLock
         Return False
@@ -210,7 +210,7 @@ Public NotInheritable Class Структура(Of ТЗначение)
             If m_Dict.Count <> СтруктураДляСравнения.Количество Then Return False
             For Each Val As КлючИЗначение(Of String, ТЗначение) In СтруктураДляСравнения
                 If Not m_Dict.ContainsKey(Val.Ключ) Then Return False
-                If Not m_Dict(Val.Ключ).Equals(Val.Значение) Then Return False
+                If Not Object.Equals(m_Dict(Val.Ключ), Val.Значение) Then Return False
             Next
         End SyncLock
         Return True

@@ -114,9 +114,13 @@ Public Class ФоновоеЗадание
                 If m_Params IsNot Nothing Then m_Params.CopyTo(Params, 1)
                 Params(0) = Отмена
                 ' Only this branch records a return value. DynamicInvoke wraps anything the
-                ' delegate throws in a TargetInvocationException, so its message is the one
-                ' stored.
-                m_ReturnValue = m_Delegat.DynamicInvoke(Params)
+                ' delegate throws in a TargetInvocationException; the delegate's own exception is
+                ' thrown on, so its message is stored and a cancel ends the task as Canceled.
+                Try
+                    m_ReturnValue = m_Delegat.DynamicInvoke(Params)
+                Catch ex As Reflection.TargetInvocationException
+                    Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+                End Try
             End If
             ' An OperationCanceledException tied to the task's own token ends the task as
             ' Canceled, not RanToCompletion. This happens even if the delegate ignored the request

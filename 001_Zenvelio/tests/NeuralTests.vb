@@ -2,7 +2,7 @@ Imports Zenvelio.Перфолента.Нейросети
 Imports Zenvelio.Перфолента.Нейросети.НаборыДанных
 Imports Zenvelio.Перфолента.Нейросети.ФункцииАктивации
 
-Public Class Issue10_NeuralTests
+Public Class NeuralTests
 
     Private Shared Function Сет(a As Double, b As Double, y As Double) As ТренировочныйСет
         Return New ТренировочныйСет(New Массив(Of Double) From {a, b}, New Массив(Of Double) From {y})

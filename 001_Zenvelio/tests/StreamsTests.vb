@@ -1,7 +1,7 @@
 Imports System.IO
 
-' Issue 4, job B4: file streams from МенеджерФайловыхПотоков, Поток and ПотокВПамяти.
-Public Class Issue4_StreamsTests
+' Job B4: file streams from МенеджерФайловыхПотоков, Поток and ПотокВПамяти.
+Public Class StreamsTests
 
     <Fact>
     Public Sub B4_FileAndMemoryStreams()

@@ -6,7 +6,7 @@ Imports WeifenLuo.WinFormsUI.Docking
 ''' Desktop jobs G1–G10 under Xvfb. A test starts the application on an STA thread and drives the
 ''' main window from ПослеНачалаРаботыСистемы; dialogs are answered by a timer, as a user would.
 ''' </summary>
-Public Class Issue9_DesktopTests
+Public Class DesktopTests
 
     Private Class Приложение
         Inherits ОбычноеПриложение

@@ -1,7 +1,7 @@
 Imports System.IO
 
-' Issue 6: the file system class ФС and the file storage ХранилищеФайлов (jobs D1-D7).
-Public Class Issue6_FilesTests
+' The file system class ФС and the file storage ХранилищеФайлов (jobs D1-D7).
+Public Class FilesTests
 
     Private Shared ReadOnly S As String = Path.DirectorySeparatorChar
 

@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Threading
 Imports Microsoft.Win32
 
-Public Class Issue4_ToolsTests
+Public Class ToolsTests
 
     ' B1: named test, direct and fluent checks, labels, a timed interval, both reports, report into a stream.
     <Fact>
@@ -131,7 +131,8 @@ Public Class Issue4_ToolsTests
                     Thread.Sleep(5)
                 Loop
             End Sub))
-        Thread.Sleep(50)
+        ' A busy thread pool may start the job late.
+        SpinWait.SpinUntil(Function() Отменяемое.Состояние = СостояниеФоновогоЗадания.Активно, 10000)
         Assert.Equal(СостояниеФоновогоЗадания.Активно, Отменяемое.Состояние)
         Отменяемое.Отменить()
         Assert.Throws(Of AggregateException)(Sub() Отменяемое.ОжидатьЗавершения(10))
@@ -140,6 +141,24 @@ Public Class Issue4_ToolsTests
         Assert.Throws(Of AggregateException)(Sub() Ошибочное.ОжидатьЗавершения(10))
         Assert.Equal(СостояниеФоновогоЗадания.ЗавершеноАварийно, Ошибочное.Состояние)
         Assert.Contains("сбой", Ошибочное.ИнформацияОбОшибке)
+        ' A job written as a function reports its own error and ends cancelled when cancelled.
+        Dim ОшибочнаяФункция = МенеджерФоновыхЗаданий.Выполнить(New Func(Of ОтменаЗадания, Object)(
+            Function(О)
+                Throw New InvalidOperationException("сбой-функции")
+            End Function))
+        Assert.Throws(Of AggregateException)(Sub() ОшибочнаяФункция.ОжидатьЗавершения(10))
+        Assert.Contains("сбой-функции", ОшибочнаяФункция.ИнформацияОбОшибке)
+        Dim ОтменяемаяФункция = МенеджерФоновыхЗаданий.Выполнить(New Func(Of ОтменаЗадания, Object)(
+            Function(О)
+                Do
+                    О.ОтменитьЕслиЗапрошена()
+                    Thread.Sleep(5)
+                Loop
+            End Function))
+        Assert.True(SpinWait.SpinUntil(Function() ОтменяемаяФункция.Состояние = СостояниеФоновогоЗадания.Активно, 10000))
+        ОтменяемаяФункция.Отменить()
+        Assert.Throws(Of AggregateException)(Sub() ОтменяемаяФункция.ОжидатьЗавершения(10))
+        Assert.Equal(СостояниеФоновогоЗадания.Отменено, ОтменяемаяФункция.Состояние)
     End Sub
 
     ' Parameters from a Массив reach a fixed-arity procedure after Отмена; filters by name, method and id;
@@ -159,6 +178,7 @@ Public Class Issue4_ToolsTests
         МенеджерФоновыхЗаданий.ОжидатьЗавершенияЛюбого(Оба, 10)
         Assert.IsType(Of ОтменаЗадания)(Получено(0))
         Assert.Equal({"x", 2}, Получено.Skip(1))
+        SpinWait.SpinUntil(Function() Долгое.Состояние = СостояниеФоновогоЗадания.Активно, 10000)
         Assert.Equal(СостояниеФоновогоЗадания.Активно, Долгое.Состояние)
         МенеджерФоновыхЗаданий.УдалитьЗавершенные()
         Assert.Same(Долгое, Assert.Single(МенеджерФоновыхЗаданий.ПолучитьФоновыеЗадания(Отбор)))
@@ -198,7 +218,7 @@ Public Class Issue4_ToolsTests
     ' The default browser command follows the per-user ProgId to its open command.
     <Fact>
     Public Sub B3_ПрограммаПросмотра_ИзРеестра()
-        Dim ProgId = "Zenvelio.Issue4." & Guid.NewGuid().ToString("N")
+        Dim ProgId = "Zenvelio.ToolsTests." & Guid.NewGuid().ToString("N")
         Dim Выбор = "Software\Microsoft\Windows\Shell\Associations\UrlAssociations\http\UserChoice"
         Try
             Registry.CurrentUser.CreateSubKey(Выбор).SetValue("ProgId", ProgId)

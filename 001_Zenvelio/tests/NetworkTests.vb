@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Threading
 
-Public Class Issue7_NetworkTests
+Public Class NetworkTests
 
     Private Shared ReadOnly Loopback As Byte() = {127, 0, 0, 1}
 

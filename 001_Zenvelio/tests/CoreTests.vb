@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Threading
 
-Public Class Issue3_CoreTests
+Public Class CoreTests
 
     ' ---- A1 УниТип
     <Fact>
@@ -81,6 +81,10 @@ Public Class Issue3_CoreTests
         Dim д As New Структура(Of Integer)
         д.ЗагрузитьЗначения(с)
         Assert.True(д.СтруктурыРавны(с) AndAlso д.Equals(с))
+        ' A key may hold no value; an empty value equals only Nothing.
+        Dim п As New Структура(Of String)("u,v", "1")
+        Assert.True(п.СтруктурыРавны(New Структура(Of String)("u,v", "1")) AndAlso п.СодержитЗначение("1"))
+        Assert.False(п.СтруктурыРавны(New Структура(Of String)("u,v", "1", "2")))
         Assert.Throws(Of ArgumentException)(Function() с("нет"))
         Assert.Throws(Of Exception)(Sub() с.Удалить("нет"))
     End Sub
@@ -116,7 +120,9 @@ Public Class Issue3_CoreTests
         Assert.True(УникальныйИдентификатор.ПроверитьСтроку(s))
         Assert.False(УникальныйИдентификатор.ПроверитьСтроку("0f8fad5b"))
         Dim u2 As New УникальныйИдентификатор(New Guid(s))
-        Assert.True(u = u2 AndAlso u.Equals(u2))
+        Assert.True(u = u2 AndAlso u.Equals(u2) AndAlso Object.Equals(u, u2))
+        Assert.Single(New HashSet(Of Object) From {u, u2})
+        Assert.True(New УниТип(u) = New УниТип(u2))
         Assert.Equal(0, u.CompareTo(u2))
         Assert.NotEqual(0, u.CompareTo(New УникальныйИдентификатор()))
     End Sub
@@ -217,6 +223,15 @@ Public Class Issue3_CoreTests
         Dim ожид As String = Лексемы(New ЧтениеJSON(json))
         Assert.Equal("НачалоОбъекта=;ИмяСвойства=а;НачалоМассива=;ЦелоеЧисло=1;ВещественноеЧисло=2.5;Строка=ё;" &
                      "КонецМассива=;ИмяСвойства=б;Булево=True;ИмяСвойства=в;Null=;КонецОбъекта=", ожид.Replace(",", "."))
+        ' Skipping a container or a property passes the whole value, nested ones included.
+        Dim ч As New ЧтениеJSON("[{""a"":[1,2]},3]")
+        ч.Прочитать() : ч.Прочитать()
+        ч.Пропустить()
+        Assert.Equal(3L, ч.ТекущееЗначение)
+        ч = New ЧтениеJSON("{""p"":{""r"":1},""q"":2}")
+        ч.Прочитать() : ч.Прочитать()
+        ч.Пропустить()
+        Assert.Equal("q", ч.ТекущееЗначение)
         Assert.Equal(ожид, Лексемы(New ЧтениеJSON(New MemoryStream(Text.Encoding.UTF8.GetBytes(json)))))
         Dim файл As String = Path.GetTempFileName()
         Try

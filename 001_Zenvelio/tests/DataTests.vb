@@ -1,4 +1,4 @@
-Public Class Issue8_DataTests
+Public Class DataTests
 
     ' What an .xlsx holds, read with the OpenXml package itself: cell text or "=formula" by reference,
     ' "ref#" the number format, "ref!" the comment.

@@ -1,7 +1,7 @@
 Imports System.Drawing
 Imports System.IO
 
-Public Class Issue5_GraphicsTests
+Public Class GraphicsTests
 
     Private Shared Function ВременныйФайл(Имя As String, Данные As Byte()) As String
         Dim Путь As String = Path.Combine(Path.GetTempPath(), "issue5_" & Guid.NewGuid().ToString("N") & Имя)
