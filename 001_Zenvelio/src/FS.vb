@@ -171,7 +171,8 @@ Public Class ФС
 		m_LastError = ""
 		Dim ОбычныйПутьКИсточнику As String = Environment.ExpandEnvironmentVariables(ПутьКФайлуИсточнику)
 		Dim ОбычныйПутьКПриемнику As String = Environment.ExpandEnvironmentVariables(ПутьКФайлуПриемнику)
-		If( Not IO.File.Exists(ОбычныйПутьКИсточнику) ) Then
+		Dim ЭтоКаталог As Boolean = Directory.Exists(ОбычныйПутьКИсточнику)
+		If( Not ЭтоКаталог AndAlso Not IO.File.Exists(ОбычныйПутьКИсточнику) ) Then
 			m_LastError = "Файл источник не существует."
 			Return False
 		End If
@@ -190,9 +191,13 @@ Public Class ФС
 				Directory.CreateDirectory( parentDirectory )
 			End If
 
-			' File.Move throws if the target already exists, so an existing destination file makes
-			' this return False.
-			IO.File.Move( ОбычныйПутьКИсточнику, ОбычныйПутьКПриемнику )
+			' File.Move and Directory.Move throw if the target already exists, so an existing
+			' destination makes this return False.
+			If( ЭтоКаталог ) Then
+				Directory.Move( ОбычныйПутьКИсточнику, ОбычныйПутьКПриемнику )
+			Else
+				IO.File.Move( ОбычныйПутьКИсточнику, ОбычныйПутьКПриемнику )
+			End If
 			Return True
 		Catch e As Exception
 			m_LastError = e.Message
@@ -320,7 +325,12 @@ Public Class ФС
 			Return False
 		End If
 
-		' Only the files directly in the folder are removed; subfolders and their contents remain.
+		' The subfolders with their contents are removed, then the files.
+		For Each кат As Каталог In ВыбратьКаталоги(Путь)
+			If( Not УдалитьКаталог(кат.ПолноеИмя) ) Then
+				Return False
+			End If
+		Next
 		Return УдалитьФайлы(Путь, Nothing, False)
 	End Function
 
@@ -807,7 +817,7 @@ Public Class ФС
 						Do
 							Dim kStr As String = stream1.ReadLine()
 							If( kStr Is Nothing ) Then
-								If( n < НомерСтроки ) Then
+								If( n <= НомерСтроки ) Then
 									For i As Integer = n To НомерСтроки-1
 										stream2.WriteLine("")
 									Next
@@ -893,7 +903,7 @@ Public Class ФС
 						Do
 							Dim kStr As String = stream1.ReadLine()
 							If( kStr Is Nothing ) Then
-								If( n < НомерСтроки ) Then
+								If( n <= НомерСтроки ) Then
 									For i As Integer = n To НомерСтроки-1
 										stream2.WriteLine("")
 									Next

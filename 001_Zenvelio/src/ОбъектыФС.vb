@@ -82,4 +82,32 @@ Public Class Диск
         m_Info = Инфо
     End Sub
 
+    <EnglishAlias("Name")>
+    Public ReadOnly Property Имя As String
+        Get
+            Return m_Info.Name
+        End Get
+    End Property
+
+    <EnglishAlias("DriveType")>
+    Public ReadOnly Property Тип As ТипыДисков
+        Get
+            Return CType(m_Info.DriveType, ТипыДисков)
+        End Get
+    End Property
+
+    <EnglishAlias("TotalSize")>
+    Public ReadOnly Property ОбщийРазмер As Long
+        Get
+            Return m_Info.TotalSize
+        End Get
+    End Property
+
+    <EnglishAlias("FreeSpace")>
+    Public ReadOnly Property СвободноеМесто As Long
+        Get
+            Return m_Info.TotalFreeSpace
+        End Get
+    End Property
+
 End Class

@@ -43,15 +43,19 @@ Public Class FilesTests
         Assert.True(ФС.ПереместитьФайл(Path.Combine(root, "c", "a.txt"), Path.Combine(root, "m", "x.txt")))
         Assert.False(File.Exists(Path.Combine(root, "c", "a.txt")))
         Assert.Equal("A", File.ReadAllText(Path.Combine(root, "m", "x.txt")))
+        ' A folder moves with its content; an existing destination folder takes it under its name.
+        Assert.True(ФС.ПереместитьФайл(dst, Path.Combine(root, "m")))
+        Assert.False(Directory.Exists(dst))
+        dst = Path.Combine(root, "m", "dst")
+        Assert.Equal("B", File.ReadAllText(Path.Combine(dst, "sub", "b.txt")))
 
         Assert.True(ФС.ОбеспечитьКаталог(Path.Combine(root, "m")))
         Assert.False(ФС.ОбеспечитьКаталог(Path.Combine(root, "m", "x.txt")))
-        ' Only the folder's own files go; the subfolder stays.
-        Assert.True(ФС.ОбеспечитьПустойКаталог(dst))
-        Assert.False(File.Exists(Path.Combine(dst, "a.txt")))
-        Assert.True(File.Exists(Path.Combine(dst, "sub", "b.txt")))
         Assert.True(ФС.УдалитьФайлы(dst, "*.txt", True))
         Assert.False(File.Exists(Path.Combine(dst, "sub", "b.txt")))
+        ' Subfolders go with their content as well as files.
+        Assert.True(ФС.ОбеспечитьПустойКаталог(src))
+        Assert.True(ФС.КаталогПустой(src))
 
         Assert.True(ФС.УдалитьФайл(Path.Combine(root, "m", "x.txt")))
         Assert.False(File.Exists(Path.Combine(root, "m", "x.txt")))
@@ -78,6 +82,7 @@ Public Class FilesTests
         Assert.True(ФС.СоответствуетМаске("a1.md", "a?.md"))
         Assert.False(ФС.СоответствуетМаске("ab1.md", "a?.md"))
         Assert.True(ФС.СоответствуетМаске("noext", ФС.ПолучитьМаскуВсеФайлы()))
+        Assert.True(ФС.СоответствуетМаске("README", "*.*"))
 
         ' A missing folder counts as empty; the error text tells it apart.
         Assert.True(ФС.КаталогПустой(Path.Combine(root, "none")))
@@ -94,7 +99,9 @@ Public Class FilesTests
         File.WriteAllText(Path.Combine(root, "y.md"), "")
 
         Assert.NotEmpty(ФС.ВыбратьДиски())
-        Assert.NotNull(ФС.ПолучитьДиск(Path.GetPathRoot(root)))
+        Dim диск = ФС.ПолучитьДиск(Path.GetPathRoot(root)), инфо As New DriveInfo(Path.GetPathRoot(root))
+        Assert.Equal({инфо.Name, CInt(инфо.DriveType).ToString()}, {диск.Имя, CInt(диск.Тип).ToString()})
+        Assert.True(диск.ОбщийРазмер > 0 AndAlso диск.СвободноеМесто <= диск.ОбщийРазмер)
 
         Dim names = ФС.ВыбратьКаталоги(root).Select(Function(k) k.ПолноеИмя).OrderBy(Function(n) n).ToArray()
         Assert.Equal({Path.Combine(root, "a"), Path.Combine(root, "b")}, names)
@@ -127,8 +134,11 @@ Public Class FilesTests
         Assert.True(ФС.ЗаписатьСтроку(f, 2, "B"))
         Assert.True(ФС.ВставитьСтроку(f, 2, "x"))
         Assert.Equal({"a", "x", "B", "c"}, File.ReadAllLines(f))
-        Assert.True(ФС.ЗаписатьСтроку(f, 6, "z"))
-        Assert.Equal({"a", "x", "B", "c", "", "z"}, File.ReadAllLines(f))
+        ' One past the end, then further on.
+        Assert.True(ФС.ВставитьСтроку(f, 5, "y"))
+        Assert.True(ФС.ЗаписатьСтроку(f, 6, "w"))
+        Assert.True(ФС.ЗаписатьСтроку(f, 8, "z"))
+        Assert.Equal({"a", "x", "B", "c", "y", "w", "", "z"}, File.ReadAllLines(f))
         Assert.Equal("", ФС.ПрочитатьСтроку(f, 9))
         Assert.True(ФС.ВставитьСтроку(Path.Combine(root, "new.txt"), 2, "n"))
         Assert.Equal({"", "n"}, File.ReadAllLines(Path.Combine(root, "new.txt")))
@@ -228,6 +238,9 @@ Public Class FilesTests
                 х.Прочитать(e4.Идентификатор, п)
                 Assert.Contains("т1", п.Текст)
                 Assert.ThrowsAny(Of Exception)(Sub() х.Извлечь("нет", Path.Combine(root, "x")))
+                ' An unknown id leaves an existing destination file untouched.
+                Assert.ThrowsAny(Of Exception)(Sub() х.Извлечь(New УникальныйИдентификатор(), Path.Combine(root, "out1.txt")))
+                Assert.Equal("file", File.ReadAllText(Path.Combine(root, "out1.txt")))
 
                 Assert.True(х.Существует("docs/b.bin"))
                 Assert.False(х.Существует("docs/c.bin"))

@@ -127,6 +127,7 @@ Namespace Global.Numeria.IO
         End Function
 
         Public Function Read(id As Guid, destFile As String) As EntryInfo
+            Existing(id) ' an unknown id throws before the file is opened
             Using dest As New FileStream(destFile, FileMode.Create, FileAccess.Write)
                 Return Read(id, dest)
             End Using
