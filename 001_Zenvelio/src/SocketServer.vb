@@ -179,16 +179,20 @@ Public Class TCPСервер
     ''' </summary>
     ''' <param name="ОписаниеОповещения"></param>
     <EnglishAlias("BeginAcceptConnection")> _
-    Public Async Sub НачатьПринятиеСоединения(ОписаниеОповещения As ОписаниеОповещения)
+    Public Sub НачатьПринятиеСоединения(ОписаниеОповещения As ОписаниеОповещения)
         If ОписаниеОповещения Is Nothing OrElse ОписаниеОповещения.ПроцедураОповещения Is Nothing Then
             Throw New Exception("Не задана процедура оповещения!")
         End If
+        ПринятьСоединение(ОписаниеОповещения)
+    End Sub
+
+    Private Async Sub ПринятьСоединение(ОписаниеОповещения As ОписаниеОповещения)
         If _ct.IsCancellationRequested Then Exit Sub
         Dim tempTcpClient_ As TcpClient
         Try
             ' Exceptions after this Await cannot reach the caller of an Async Sub, so accept
-            ' errors go to ПроцедураОбработкиОшибок. The argument check above still throws
-            ' synchronously to the caller.
+            ' errors go to ПроцедураОбработкиОшибок. The argument check in НачатьПринятиеСоединения
+            ' throws to the caller.
             tempTcpClient_ = Await _listener.AcceptTcpClientAsync()
             If _ct.IsCancellationRequested Then Exit Sub
         Catch ex As Exception

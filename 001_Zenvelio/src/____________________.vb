@@ -176,7 +176,8 @@ Public Class МетаданныеМедиафайла
 	
 	Public ReadOnly Property ДлинаФайла() As long
 		Get
-		Return m_File.Length
+		' TagLib has closed the file, and the length it reports then is 0.
+		Return New FileInfo(m_Path).Length
 		End Get
 	End Property
 	

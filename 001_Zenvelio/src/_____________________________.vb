@@ -100,7 +100,7 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
         m_outputWindow.Show(MainDockPanel)
     End Sub
 
-    Private Sub СоздатьToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles СоздатьToolStripMenuItem.Click
+    Private Sub СоздатьToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles СоздатьToolStripMenuItem.Click, ПИСтандартнаяНовый.Click
         Dim openDocument As New ОбычнаяФормаДокумента
         ' Lets the document's menu merge into the main menu.
         openDocument.MenuStrip1.AllowMerge = True

@@ -201,7 +201,7 @@ Public Class DesktopTests
         Dim Вопросы As New List(Of String)
         Запустить(Sub(пр)
                       Dim О = пр.ГлавноеОкно
-                      О.СоздатьToolStripMenuItem.PerformClick()
+                      О.ПИСтандартнаяНовый.PerformClick()
                       Dim Док = О.MainDockPanel.Documents.OfType(Of ОбычнаяФормаДокумента).Single()
                       Док.Текст.Text = "привет мир"
                       Док.Текст.Focus()

@@ -151,6 +151,7 @@ Public Class GraphicsTests
         Assert.Contains("[Tag] PerformersRole: ", Строки) ' roles not set are Nothing
         Assert.Contains("[Properties] AudioSampleRate: 8000", Строки)
         Assert.Empty(м.ВыбратьОшибки())
+        Assert.Equal(New FileInfo(Путь).Length, м.ДлинаФайла)
         Assert.Equal(Date.MinValue, м.ПолучитьДатуСозданияКартинки())
         ' A photo: the date is written into the picture's tags and read back.
         Dim Фото As String = JpegСДатой("2020:01:02 03:04:05")
@@ -171,6 +172,8 @@ Public Class GraphicsTests
     <Fact>
     Sub C6_Речь()
         Using с As New Речь.Синтезатор()
+            ' A new synthesizer speaks English.
+            Assert.Equal("en", с.Голос.Культура.TwoLetterISOLanguageName)
             Assert.Contains("Russian", с.ПолучитьИменаГолосов())
             Assert.Equal({"Russian"}, с.ПолучитьИменаГолосов("ru_RU"))
             с.ВыбратьГолос("Russian")

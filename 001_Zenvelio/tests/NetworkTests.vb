@@ -55,7 +55,8 @@ Public Class NetworkTests
         Assert.NotNull(сервер.ОжидатьСоединения(2000))
         второй.Закрыть()
 
-        ' One asynchronous accept with a notification description.
+        ' One asynchronous accept with a notification description; without one the caller gets the error.
+        Assert.Equal("Не задана процедура оповещения!", Assert.Throws(Of Exception)(Sub() сервер.НачатьПринятиеСоединения(Nothing)).Message)
         Dim параметры As Object = Nothing
         Dim готово As New ManualResetEventSlim()
         сервер.НачатьПринятиеСоединения(New ОписаниеОповещения(

@@ -165,7 +165,7 @@ Namespace System.Speech.Synthesis
         Private m_ДлинаДанных As Long
 
         Public Sub New()
-            m_Голос = If(GetInstalledVoices().FirstOrDefault(Function(г) г.VoiceInfo.Id = "en"), GetInstalledVoices().First()).VoiceInfo
+            m_Голос = If(GetInstalledVoices().FirstOrDefault(Function(г) г.VoiceInfo.Id = "en-us"), GetInstalledVoices().First()).VoiceInfo
         End Sub
 
         Public ReadOnly Property Voice As VoiceInfo
