@@ -477,7 +477,7 @@ Public Class ФС
 							Dim subDirs As String() = IO.Directory.GetDirectories(kDir)
 							If( Not ИскатьВПодкаталогах ) Then
 								' Выбираем каталоги только из данного каталога
-								For i As Integer = subDirs.Length - 1 To 0 Step -1
+								For i As Integer = 0 To subDirs.Length - 1
 									res.Add( new Каталог( New IO.DirectoryInfo(subDirs(i)) ) )
 								Next
 								' Without recursion only one level is listed, so the walk ends
@@ -740,9 +740,12 @@ Public Class ФС
 
 		' The extension is appended to the whole generated name, e.g. "tmp1A2B.tmp" with ".log"
 		' gives "tmp1A2B.tmp.log". That longer path is the one written and returned.
-		Dim filename As String = ПолучитьИмяВременногоФайла() & Расширение
+		Dim tempName As String = ПолучитьИмяВременногоФайла()
+		Dim filename As String = tempName & Расширение
 		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(filename)
 		Try
+			' The empty file made under the name without the extension is not the one written.
+			File.Delete(tempName)
 			Using stream As New StreamWriter(ОбычныйПутьККаталогу)
 				stream.Write(Текст)
 				Return filename
@@ -772,9 +775,12 @@ Public Class ФС
 			End If
 		End If
 
-		Dim filename As String = ПолучитьИмяВременногоФайла() & Расширение
+		Dim tempName As String = ПолучитьИмяВременногоФайла()
+		Dim filename As String = tempName & Расширение
 		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(filename)
 		Try
+			' The empty file made under the name without the extension is not the one written.
+			File.Delete(tempName)
 			' FileMode.Create truncates the file if it already exists.
 			Using stream As New FileStream(ОбычныйПутьККаталогу, FileMode.Create )
 				stream.Write(МассивБайтов,0,МассивБайтов.Length)
@@ -886,7 +892,6 @@ Public Class ФС
 	Public Shared Function ВставитьСтроку(ПутьКФайлу As String, НомерСтроки As Integer, Строка As String) As Boolean
 		m_LastError = ""
 		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
-		Dim tempName As String = IO.Path.GetTempFileName()
 		Try
 			If( Not IO.File.Exists(ОбычныйПутьККаталогу) ) Then
 				Using stream As New StreamWriter(ОбычныйПутьККаталогу)
@@ -897,6 +902,7 @@ Public Class ФС
 				End Using
 				Return True
 			Else
+				Dim tempName As String = IO.Path.GetTempFileName()
 				Using stream2 As New IO.StreamWriter(tempName)
 					Using stream1 As New IO.StreamReader(ОбычныйПутьККаталогу)
 						Dim n As Integer = 1

@@ -62,11 +62,12 @@ Public Class МенеджерФайловыхПотоков
 
     <EnglishAliasAttribute("Create")>
     Public Shared Function Создать(ПолноеИмяФайла As String, Optional РазмерБуфера As Integer = 0) As ФайловыйПоток
-        ' A buffer size of 0 selects the 4096-byte default, as in Открыть.
+        ' A buffer size of 0 selects the 4096-byte default, as in Открыть. An existing file is
+        ' emptied.
         If РазмерБуфера = 0 Then
-            Return New ФайловыйПоток(ПолноеИмяФайла, РежимОткрытияФайла.ОткрытьИлиСоздать, ДоступКФайлу.ЧтениеИЗапись, 4096)
+            Return New ФайловыйПоток(ПолноеИмяФайла, РежимОткрытияФайла.Создать, ДоступКФайлу.ЧтениеИЗапись, 4096)
         Else
-            Return New ФайловыйПоток(ПолноеИмяФайла, РежимОткрытияФайла.ОткрытьИлиСоздать, ДоступКФайлу.ЧтениеИЗапись, РазмерБуфера)
+            Return New ФайловыйПоток(ПолноеИмяФайла, РежимОткрытияФайла.Создать, ДоступКФайлу.ЧтениеИЗапись, РазмерБуфера)
         End If
     End Function
 

@@ -190,11 +190,17 @@ Public Class HTTPОтвет
         Private _backFileIsTemp As Boolean = False ' Временное ли это хранилище?
         Private _inMemBody() As Byte        ' Тело ответа, если его размер не превышает порог
         Public Sub New(ByVal response As HttpWebResponse, ByVal dumpToFile As String)
-            If String.IsNullOrEmpty(dumpToFile) Then
-                InitInMemoryResponse(response)
-            Else
-                InitFileBackedResponse(response, dumpToFile)
-            End If
+            Try
+                If String.IsNullOrEmpty(dumpToFile) Then
+                    InitInMemoryResponse(response)
+                Else
+                    InitFileBackedResponse(response, dumpToFile)
+                End If
+            Catch
+                ' No one can dispose a body that was never built, so its temporary file goes here.
+                Dispose()
+                Throw
+            End Try
         End Sub
 
         Private Sub InitInMemoryResponse(ByVal response As HttpWebResponse)

@@ -196,10 +196,8 @@ Public Class TCPСервер
             tempTcpClient_ = Await _listener.AcceptTcpClientAsync()
             If _ct.IsCancellationRequested Then Exit Sub
         Catch ex As Exception
-            ' ДополнительныеПараметры is overwritten with the exception, so the error procedure
-            ' receives the exception in both arguments, and the description keeps it afterwards.
+            ' The error procedure receives the exception and the caller's additional parameters.
             If ОписаниеОповещения.ПроцедураОбработкиОшибок IsNot Nothing Then
-                ОписаниеОповещения.ДополнительныеПараметры = ex
                 ОписаниеОповещения.ПроцедураОбработкиОшибок.DynamicInvoke(ex, ОписаниеОповещения.ДополнительныеПараметры)
             End If
             ' With no error procedure the accept error is dropped. The notification call below is
@@ -215,7 +213,14 @@ Public Class TCPСервер
     <EnglishAlias("BeginAcceptConnection")> _
     Public Async Sub НачатьПринятиеСоединения()
         If _ct.IsCancellationRequested Then Exit Sub
-        Dim tempTcpClient_ = Await _listener.AcceptTcpClientAsync()
+        Dim tempTcpClient_ As TcpClient
+        Try
+            tempTcpClient_ = Await _listener.AcceptTcpClientAsync()
+        Catch ex As Exception
+            ' An Async Sub has no caller to take the error, such as the one of a stop while the
+            ' accept waits, so the accept just ends.
+            Exit Sub
+        End Try
         ' Using disposes the accepted TcpClient as soon as the event handlers return, so handlers
         ' must finish all work with the TCPКлиент synchronously. With no subscribers, the
         ' connection is closed at once.
@@ -309,13 +314,17 @@ Public Class TCPСервер
         If _ct.IsCancellationRequested Then Exit Sub
 
         ' Same order as in ProcessRequest2: re-arm first, then finish this accept, so handlers of
-        ' different connections can overlap on separate threads. This path has no Try, so an
-        ' exception from EndAcceptTcpClient or from an event handler leaves the callback thread.
+        ' different connections can overlap on separate threads. This path has no error
+        ' procedure, so an exception from EndAcceptTcpClient or from an event handler is dropped
+        ' and the loop goes on.
         listener.BeginAcceptTcpClient(AddressOf ProcessRequest, listener)
-        Dim client = listener.EndAcceptTcpClient(arg)
+        Try
+            Dim client = listener.EndAcceptTcpClient(arg)
 
-        RaiseEvent СобытиеОбработатьЗапрос(Me, New TCPКлиент(client))
-        If _АвтоматическиЗавершатьСоединения Then client.Close()
+            RaiseEvent СобытиеОбработатьЗапрос(Me, New TCPКлиент(client))
+            If _АвтоматическиЗавершатьСоединения Then client.Close()
+        Catch ex As Exception
+        End Try
         Return
     End Sub
 
@@ -655,17 +664,8 @@ Public Class TCPКлиент
     <EnglishAlias("IPAddress")> _
     Public ReadOnly Property IPАдрес As Byte()
         Get
-            ' These are the bytes of the whole serialized socket address (family, port and
-            ' address), not just the IP. For IPv4 it is 16 bytes, with the address at offsets 4 to
-            ' 7.
-            Dim address As SocketAddress = _client.Client.RemoteEndPoint.Serialize()
-            Dim result(address.Size - 1) As Byte
-
-            For I = 0 To address.Size - 1
-                result(I) = address(I)
-            Next
-
-            Return result
+            ' 4 bytes for IPv4, 16 for IPv6.
+            Return DirectCast(_client.Client.RemoteEndPoint, IPEndPoint).Address.GetAddressBytes()
         End Get
     End Property
 
@@ -851,7 +851,9 @@ Public Class FTPФайл
         ' Each call sends a new MDTM request, and nothing is cached.
         Dim request = _conn.GetRequest(ПолноеИмя)
         request.Method = "MDTM"
-        Return DirectCast(request.GetResponse(), FtpWebResponse).LastModified
+        Using response = DirectCast(request.GetResponse(), FtpWebResponse)
+            Return response.LastModified
+        End Using
     End Function
 
     ''' <summary>
@@ -880,7 +882,9 @@ Public Class FTPФайл
         ' Each call sends a new SIZE request, and nothing is cached.
         Dim request = _conn.GetRequest(ПолноеИмя)
         request.Method = "SIZE"
-        Return DirectCast(request.GetResponse(), FtpWebResponse).ContentLength
+        Using response = DirectCast(request.GetResponse(), FtpWebResponse)
+            Return response.ContentLength
+        End Using
     End Function
 
     Public Overrides Function ToString() As String

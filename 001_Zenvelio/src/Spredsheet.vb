@@ -765,22 +765,29 @@ Public Class ТабличныйДокумент
     End Function
     <EnglishAlias("Read")>
     Public Sub Прочитать(ПолноеИмяФайла As String, Optional ИмяЛиста As String = "", Optional СпособЧтенияЗначений As Object = Nothing)
-        ' Replaces the whole document. The file name is recorded only after the load succeeds.
+        ' Replaces the whole document and releases the old one. The file name is recorded only
+        ' after the load succeeds.
+        Dim old = m_Doc
         m_Doc = New SLDocument(ПолноеИмяФайла, ИмяЛиста)
+        old?.Dispose()
         ИспользуемоеИмяФайла = ПолноеИмяФайла
     End Sub
     <EnglishAlias("Read")>
     Public Sub Прочитать(Поток As System.IO.Stream, Optional ИмяЛиста As String = "", Optional СпособЧтенияЗначений As Object = Nothing)
-        ' Replaces the whole document. The recorded file name is cleared because a stream has no
-        ' name.
+        ' Replaces the whole document and releases the old one. The recorded file name is cleared
+        ' because a stream has no name.
+        Dim old = m_Doc
         m_Doc = New SLDocument(Поток, ИмяЛиста)
+        old?.Dispose()
         ИспользуемоеИмяФайла = ""
     End Sub
     <EnglishAlias("ReadFromStream")>
     Public Sub ПрочитатьИзПотока(Поток As System.IO.Stream, Optional ЗакрыватьПоток As Boolean = True) Implements ИПрочитатьИзПотока.ПрочитатьИзПотока
         ' The stream is closed only after the document has been built from it. Pass False to keep
-        ' using the stream afterwards.
+        ' using the stream afterwards. The old document is released.
+        Dim old = m_Doc
         m_Doc = New SLDocument(Поток, "")
+        old?.Dispose()
         If ЗакрыватьПоток Then Поток.Close()
     End Sub
     <EnglishAlias("WriteToStream")>

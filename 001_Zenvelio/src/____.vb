@@ -425,7 +425,8 @@ Public Class Речь
             End Get
         End Property
         Public Shared Widening Operator CType(Значение As Prompt) As Текст
-            Return New Текст(Значение)
+            ' No prompt, such as when nothing is being spoken, gives no Текст.
+            Return If(Значение Is Nothing, Nothing, New Текст(Значение))
         End Operator
         Public Shared Widening Operator CType(Значение As Текст) As Prompt
             Return Значение.m_prompt

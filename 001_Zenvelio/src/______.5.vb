@@ -945,7 +945,7 @@ Public Structure УниТип
             ' without IComparable, or a CompareTo that rejects the operand all end in the
             ' invalid-argument exception.
             Try
-                Return (DirectCast(m_Object, IComparable).CompareTo(УниТип.Значение) = -1)
+                Return (DirectCast(m_Object, IComparable).CompareTo(УниТип.Значение) < 0)
             Catch
             End Try
         End If
@@ -977,7 +977,7 @@ Public Structure УниТип
             End If
         Else
             Try
-                Return (DirectCast(m_Object, IComparable).CompareTo(УниТип.Значение) = 1)
+                Return (DirectCast(m_Object, IComparable).CompareTo(УниТип.Значение) > 0)
             Catch
             End Try
         End If

@@ -240,6 +240,8 @@ Public Class Картинка
 
         If Me._Тип = ТипКартинки.Bitmap OrElse Me._Тип = ТипКартинки.Bitmap Then
             Me.m_BitmapSource = ToBitmapSource(Me.m_Bitmap)
+            ' A failed conversion keeps the picture as a Bitmap.
+            If Me.m_BitmapSource Is Nothing Then Throw New Exception("Не удалось преобразовать картинку в BitmapSource.")
             ' The old Bitmap is disposed once it has been copied. Any Bitmap handed out earlier by
             ' the Bitmap property or a CType conversion becomes unusable after this.
             Me.m_Bitmap.Dispose()
@@ -367,6 +369,9 @@ Public Class Картинка
     ''' Builds a new 32bpp premultiplied-ARGB Bitmap that the caller owns. The source is only read.
     ''' </summary>
     Friend Shared Function ToBitmap(ByVal source As BitmapSource) As Bitmap
+        ' CopyPixels copies in the source's own format, so a 24-bit source, such as a decoded
+        ' JPEG, is first converted to the premultiplied BGRA of the bitmap.
+        source = New FormatConvertedBitmap(source, System.Windows.Media.PixelFormats.Pbgra32, Nothing, 0)
         Dim bmp As New Bitmap(
           source.PixelWidth,
           source.PixelHeight,

@@ -265,9 +265,9 @@ Public NotInheritable Class Структура(Of ТЗначение)
     End Sub
     Public Function Contains(item As КлючИЗначение(Of String, ТЗначение)) As Boolean Implements ICollection(Of КлючИЗначение(Of String, ТЗначение)).Contains
         Try
-            ' Returns True only if the key exists and its value is equal. A missing key raises an
-            ' exception inside, which is caught and gives False.
-            If m_Dict(item.Ключ).Equals(item.Значение) Then
+            ' Returns True only if the key exists and its value is equal; an empty value equals only
+            ' Nothing. A missing key raises an exception inside, which is caught and gives False.
+            If Object.Equals(m_Dict(item.Ключ), item.Значение) Then
                 Return True
             End If
         Catch
@@ -285,7 +285,7 @@ Public NotInheritable Class Структура(Of ТЗначение)
         Try
             ' The pair is removed only when the stored value matches. The check and the removal
             ' are separate steps.
-            If m_Dict(item.Ключ).Equals(item.Значение) Then
+            If Object.Equals(m_Dict(item.Ключ), item.Значение) Then
                 If Not m_Dict.TryRemove(item.Ключ, Nothing) Then
                     Throw New Exception("Ключ " & item.Ключ & " не существует.")
                 End If

@@ -935,7 +935,8 @@ Public NotInheritable Class Тестирование
         End If
         ПроверитьЛогическоеВыражение(bInternalResult, "")
 
-      Catch ex As Exception
+      Catch ex As Exception When Not Me._ОжиданиеПровалено
+        ' The exception of a check that has already failed goes on to the caller as it is.
         ПроверитьЛогическоеВыражение(False, "")
 
       End Try
@@ -1091,7 +1092,8 @@ Public NotInheritable Class Тестирование
           Next
         End If
         Me.ПроверитьЛогическоеВыражение(bContainsAny, "СОДЕРЖИТ (" & Значение & ").")
-      Catch ex As Exception
+      Catch ex As Exception When Not Me._ОжиданиеПровалено
+        ' The exception of a check that has already failed goes on to the caller as it is.
         Me.ПроверитьЛогическоеВыражение(False, "СОДЕРЖИТ (" & Значение & "). Проверка не выполнена, т.к. тип проверяемого объекта не является перечисляемой коллекцией.")
       End Try
 

@@ -79,7 +79,7 @@ Public NotInheritable Class КвалификаторыЧисла
     End Function
     ''' <summary>
     ''' Example: 5 digits with 2 fractional give decMax 999 + 99/100 = 999.99, so 1234.567 becomes
-    ''' 999.99 and 12.345 rounds to 12.34. Only the upper bound is clamped.
+    ''' 999.99, -1234.567 becomes -999.99 and 12.345 rounds to 12.34.
     ''' </summary>
     Private Function ApplyRestrictions(ByVal oValue As Object, ByVal totalDigits As Integer, ByVal fractionDigits As Integer) As Decimal
         If (totalDigits = 0) Then
@@ -100,11 +100,13 @@ Public NotInheritable Class КвалификаторыЧисла
             decResult = Math.Round(decResult, fractionDigits)
             If (decResult > decMax) Then
                 decResult = CDec(decMax)
+            ElseIf (decResult < -decMax) Then
+                decResult = -decMax
             End If
         Catch exception As System.Exception
             ' A value that cannot become Decimal, such as a Double beyond Decimal range, is
-            ' replaced by decMax.
-            decResult = CDec(decMax)
+            ' replaced by decMax of its sign.
+            decResult = If(oValue < 0, -decMax, decMax)
         End Try
         Return decResult
     End Function

@@ -144,7 +144,7 @@ Public Class ОписаниеТипов
                         res.Add(DirectCast(v.Значение, Type))
                     ElseIf v.ТипЗнч Is GetType(String) Then
                         Try
-                            res.Add(Type.GetType(GetNetTypeFromPerfolentaType(CStr(v.Значение))))
+                            res.Add(Type.GetType(GetNetTypeFromPerfolentaType(CStr(v.Значение)), True))
                         Catch ex As Exception
                             Throw New Exception("Не удалось найти тип " + v.Значение)
                         End Try

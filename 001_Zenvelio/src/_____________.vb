@@ -1,8 +1,8 @@
 Imports System.Threading
 
 ''' <summary>
-''' Both Отменить and ОтменитьЕслиЗапрошена throw OperationCanceledException only when a cancel was
-''' already requested. Neither of them requests one.
+''' Отменить requests a cancel and throws OperationCanceledException. ОтменитьЕслиЗапрошена throws
+''' it only when a cancel was already requested.
 ''' </summary>
 <PerfolentaType>
 <EnglishAlias("JobCancelation")>
@@ -20,6 +20,8 @@ Public Class ОтменаЗадания
 
     <EnglishAlias("Cancel")>
     Public Sub Отменить()
+        ' Requests the cancel, then ends the job as cancelled.
+        _tokenSource.Cancel()
         _tokenSource.Token.ThrowIfCancellationRequested()
     End Sub
 

@@ -65,9 +65,9 @@ Public MustInherit Class ОбычноеПриложение
 
             ПриЗавершенииРаботыСистемы()
         Else
-            ' Shown never fires when start-up is cancelled, so the splash is hidden here instead.
+            ' Shown never fires when start-up is cancelled, so the splash is closed here instead.
             If m_SharedformZastavka IsNot Nothing Then
-                m_SharedformZastavka.Hide()
+                m_SharedformZastavka.Close()
                 m_SharedformZastavka = Nothing
             End If
         End If
@@ -380,7 +380,7 @@ Public MustInherit Class ОбычноеПриложение
     ''' </summary>
     Private Sub m_MainWindow_Shown(sender As Object, e As EventArgs) Handles m_MainWindow.Shown
         If m_SharedformZastavka IsNot Nothing Then
-            m_SharedformZastavka.Hide()
+            m_SharedformZastavka.Close()
             m_SharedformZastavka = Nothing
         End If
 

@@ -71,21 +71,21 @@ Public Class СистемнаяИнформация
         End Get
     End Property
 
-    <EnglishAlias("RAM")>
+    <EnglishAlias("AvailableRAM")>
     Public ReadOnly Property ДоступнаяОперативнаяПамять As ULong
         Get
             Return My.Computer.Info.AvailablePhysicalMemory
         End Get
     End Property
 
-    <EnglishAlias("RAM")>
+    <EnglishAlias("VirtualMemory")>
     Public ReadOnly Property ВиртуальнаяПамять As ULong
         Get
             Return My.Computer.Info.TotalVirtualMemory
         End Get
     End Property
 
-    <EnglishAlias("RAM")>
+    <EnglishAlias("AvailableVirtualMemory")>
     Public ReadOnly Property ДоступнаяВиртуальнаяПамять As ULong
         Get
             Return My.Computer.Info.AvailableVirtualMemory
@@ -295,7 +295,7 @@ Public Class СистемнаяИнформация
         Environment.SetEnvironmentVariable(Имя, Значение)
     End Sub
 
-    <EnglishAlias("GetEnvironmentVariable")>
+    <EnglishAlias("GetEnvironmentVariables")>
     Public Function ПеременныеСреды() As Соответствие(Of String, String)
         Dim СоотВар = New Соответствие(Of String, String)
         ' Copies the variables present at call time. Later changes are not reflected.
@@ -381,9 +381,8 @@ Public Class СистемнаяИнформация
             sbCompVal.Append(mo("Product"))
         Next
         Dim BytesVar As Byte()
-        ' Under ASCII every non-ASCII character, such as Cyrillic in user names, is encoded as
-        ' "?".
-        BytesVar = System.Text.Encoding.ASCII.GetBytes(sbCompVal.ToString())
+        ' UTF-8 gives ASCII text the same bytes as ASCII and keeps Cyrillic user names apart.
+        BytesVar = System.Text.Encoding.UTF8.GetBytes(sbCompVal.ToString())
         Dim md5 As Security.Cryptography.MD5
         md5 = Security.Cryptography.HashAlgorithm.Create("MD5")
         Dim hash As Byte() = md5.ComputeHash(BytesVar)

@@ -5,39 +5,48 @@
 <PerfolentaType>
 <EnglishAlias("BackgroundJobsManager")>
 Public Class МенеджерФоновыхЗаданий
+    ' Every use of the list holds its lock, as jobs may start jobs on other threads.
     Private Shared m_FoneTasks As New List(Of ФоновоеЗадание)
 
     <EnglishAlias("Execute")>
     Public Shared Function Выполнить(Метод As [Delegate], Параметры As Массив, Optional Ключ As String = Nothing, Optional Наименование As String = Nothing) As ФоновоеЗадание
         ' The job is already running by the time it is added to the list.
         Dim J As New ФоновоеЗадание(Метод, Параметры, Ключ, Наименование)
-        m_FoneTasks.Add(J)
+        SyncLock m_FoneTasks
+            m_FoneTasks.Add(J)
+        End SyncLock
         Return J
     End Function
 
     <EnglishAlias("Execute")>
     Public Shared Function Выполнить(Метод As [Delegate], Параметры As Массив(Of Object), Optional Ключ As String = Nothing, Optional Наименование As String = Nothing) As ФоновоеЗадание
         Dim J As New ФоновоеЗадание(Метод, Параметры, Ключ, Наименование)
-        m_FoneTasks.Add(J)
+        SyncLock m_FoneTasks
+            m_FoneTasks.Add(J)
+        End SyncLock
         Return J
     End Function
 
     <EnglishAlias("Execute")>
     Public Shared Function Выполнить(Метод As [Delegate], Optional Параметры() As Object = Nothing, Optional Ключ As String = Nothing, Optional Наименование As String = Nothing) As ФоновоеЗадание
         Dim J As New ФоновоеЗадание(Метод, Параметры, Ключ, Наименование)
-        m_FoneTasks.Add(J)
+        SyncLock m_FoneTasks
+            m_FoneTasks.Add(J)
+        End SyncLock
         Return J
     End Function
 
     <EnglishAlias("FindByUUID")>
     Public Shared Function НайтиПоУникальномуИдентификатору(УникальныйИдентификатор As УникальныйИдентификатор) As ФоновоеЗадание
-        For Each J As ФоновоеЗадание In m_FoneTasks
-            ' A job's identifier is created the first time it is read, so a job matches only an
-            ' identifier that was earlier read from that same job.
-            If J.УникальныйИдентификатор = УникальныйИдентификатор Then
-                Return J
-            End If
-        Next
+        SyncLock m_FoneTasks
+            For Each J As ФоновоеЗадание In m_FoneTasks
+                ' A job's identifier is created the first time it is read, so a job matches only an
+                ' identifier that was earlier read from that same job.
+                If J.УникальныйИдентификатор = УникальныйИдентификатор Then
+                    Return J
+                End If
+            Next
+        End SyncLock
         Return Nothing
     End Function
 
@@ -77,9 +86,11 @@ Public Class МенеджерФоновыхЗаданий
         ' Without a filter, every job is returned in the order it was started. With a filter, each
         ' key present must match exactly and all keys must hold together.
         If Отбор Is Nothing Then
-            For Each J As ФоновоеЗадание In m_FoneTasks
-                М.Добавить(J)
-            Next
+            SyncLock m_FoneTasks
+                For Each J As ФоновоеЗадание In m_FoneTasks
+                    М.Добавить(J)
+                Next
+            End SyncLock
         Else
             'добавляем в массив сохраняя порядок m_FoneTasks
             Dim НайденныйУникальныйИдентификатор As УникальныйИдентификатор = Nothing
@@ -102,29 +113,31 @@ Public Class МенеджерФоновыхЗаданий
             Dim НайденныйКонец As Date? = If(Отбор.СодержитКлюч("Конец"), Отбор("Конец").ПолучитьКакДату, Nothing)
             Dim НайденноеРегламентноеЗадание As Object = If(Отбор.СодержитКлюч("РегламентноеЗадание"), Отбор("РегламентноеЗадание").Значение, Nothing)
 
-            For Each J As ФоновоеЗадание In m_FoneTasks
-                If НайденныйУникальныйИдентификатор Is Nothing OrElse Not НайденныйУникальныйИдентификатор <> J.УникальныйИдентификатор Then
-                    If НайденныйКлюч Is Nothing OrElse НайденныйКлюч = J.Ключ Then
-                        If НайденноеНаименование Is Nothing OrElse НайденноеНаименование = J.Наименование Then
-                            If НайденноеИмяМетода Is Nothing OrElse НайденноеИмяМетода = J.ИмяМетода Then
-                                If НайденноеСостояние IsNot Nothing AndAlso НайденноеСостояние <> J.Состояние Then
-                                    Continue For
+            SyncLock m_FoneTasks
+                For Each J As ФоновоеЗадание In m_FoneTasks
+                    If НайденныйУникальныйИдентификатор Is Nothing OrElse Not НайденныйУникальныйИдентификатор <> J.УникальныйИдентификатор Then
+                        If НайденныйКлюч Is Nothing OrElse НайденныйКлюч = J.Ключ Then
+                            If НайденноеНаименование Is Nothing OrElse НайденноеНаименование = J.Наименование Then
+                                If НайденноеИмяМетода Is Nothing OrElse НайденноеИмяМетода = J.ИмяМетода Then
+                                    If НайденноеСостояние IsNot Nothing AndAlso НайденноеСостояние <> J.Состояние Then
+                                        Continue For
+                                    End If
+                                    If НайденноеНачало IsNot Nothing AndAlso НайденноеНачало <> J.Начало Then
+                                        Continue For
+                                    End If
+                                    If НайденныйКонец IsNot Nothing AndAlso НайденныйКонец <> J.Конец Then
+                                        Continue For
+                                    End If
+                                    If НайденноеРегламентноеЗадание IsNot Nothing AndAlso НайденноеРегламентноеЗадание <> J.РегламентноеЗадание Then
+                                        Continue For
+                                    End If
+                                    М.Добавить(J)
                                 End If
-                                If НайденноеНачало IsNot Nothing AndAlso НайденноеНачало <> J.Начало Then
-                                    Continue For
-                                End If
-                                If НайденныйКонец IsNot Nothing AndAlso НайденныйКонец <> J.Конец Then
-                                    Continue For
-                                End If
-                                If НайденноеРегламентноеЗадание IsNot Nothing AndAlso НайденноеРегламентноеЗадание <> J.РегламентноеЗадание Then
-                                    Continue For
-                                End If
-                                М.Добавить(J)
                             End If
                         End If
                     End If
-                End If
-            Next
+                Next
+            End SyncLock
         End If
         Return М
     End Function
@@ -132,15 +145,17 @@ Public Class МенеджерФоновыхЗаданий
     <EnglishAlias("DeleteEnded")>
     Public Shared Sub УдалитьЗавершенные()
         ' Walking backwards keeps the indexes of entries not yet visited stable across RemoveAt.
-        For I As Integer = m_FoneTasks.Count To 1 Step -1
-            Dim F As ФоновоеЗадание = m_FoneTasks(I - 1)
-            ' Only terminal states are removed. Each job is disposed first, which is valid only
-            ' once its task has completed.
-            If F.Task.Status = TaskStatus.Canceled OrElse F.Task.Status = TaskStatus.Faulted OrElse F.Task.Status = TaskStatus.RanToCompletion Then
-                F.Dispose()
-                m_FoneTasks.RemoveAt(I - 1)
-            End If
-        Next
+        SyncLock m_FoneTasks
+            For I As Integer = m_FoneTasks.Count To 1 Step -1
+                Dim F As ФоновоеЗадание = m_FoneTasks(I - 1)
+                ' Only terminal states are removed. Each job is disposed first, which is valid only
+                ' once its task has completed.
+                If F.Task.Status = TaskStatus.Canceled OrElse F.Task.Status = TaskStatus.Faulted OrElse F.Task.Status = TaskStatus.RanToCompletion Then
+                    F.Dispose()
+                    m_FoneTasks.RemoveAt(I - 1)
+                End If
+            Next
+        End SyncLock
     End Sub
 
 End Class

@@ -48,6 +48,8 @@ Public Class CoreTests
         Dim чис As New ОписаниеТипов(, "ДВещ", , New КвалификаторыЧисла(5, 2, ДопустимыйЗнак.Неотрицательный))
         Assert.Equal(999.99, чис.ПривестиЗначение(1234.567).Значение)
         Assert.Equal(0.0, чис.ПривестиЗначение(-3).Значение)
+        Dim любой As New ОписаниеТипов(, "ДВещ", , New КвалификаторыЧисла(5, 2))
+        Assert.Equal(-999.99, любой.ПривестиЗначение(-1234.567).Значение)
         Dim дат As New ОписаниеТипов(, "Дата", , , , New КвалификаторыДаты(ЧастиДаты.Дата))
         Assert.Equal(New Date(2024, 5, 6), дат.ПривестиЗначение(New Date(2024, 5, 6, 7, 8, 9)).Значение)
     End Sub
@@ -63,6 +65,8 @@ Public Class CoreTests
         м.Add("Булево")
         м.Add(GetType(Integer))
         Assert.Equal({GetType(Boolean), GetType(Integer)}, New ОписаниеТипов(, New УниТип(м)).Типы())
+        м.Add("НетТакого")
+        Assert.Contains("НетТакого", Assert.Throws(Of Exception)(Function() New ОписаниеТипов(, New УниТип(м))).Message)
         Assert.Equal({GetType(Long)}, New ОписаниеТипов(, New УниТип(GetType(Long))).Типы())
     End Sub
 
@@ -85,6 +89,8 @@ Public Class CoreTests
         Dim п As New Структура(Of String)("u,v", "1")
         Assert.True(п.СтруктурыРавны(New Структура(Of String)("u,v", "1")) AndAlso п.СодержитЗначение("1"))
         Assert.False(п.СтруктурыРавны(New Структура(Of String)("u,v", "1", "2")))
+        Dim пара As New КлючИЗначение(Of String, String)("v", Nothing)
+        Assert.True(п.Contains(пара) AndAlso п.Remove(пара) AndAlso Not п.СодержитКлюч("v"))
         Assert.Throws(Of ArgumentException)(Function() с("нет"))
         Assert.Throws(Of Exception)(Sub() с.Удалить("нет"))
     End Sub

@@ -204,6 +204,7 @@ Public Class GraphicsTests
             с.Продолжить()
             Дождаться(т)
             Assert.Equal(Речь.СостояниеСинтезатора.Готов, с.Состояние)
+            Assert.Null(с.ПолучитьПроизносимыйТекст())
             Assert.Equal(m.Length, BitConverter.ToInt32(m.ToArray(), 4) + 8)
         End Using
     End Sub

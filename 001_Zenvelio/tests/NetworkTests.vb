@@ -40,6 +40,7 @@ Public Class NetworkTests
 
         Dim клиент As New TCPКлиент("127.0.0.1", порт)
         Dim принятый = сервер.ПринятьСоединение()
+        Assert.Equal(Loopback, принятый.IPАдрес)
         клиент.ОтправитьСтроку("Привет")
         Assert.Equal("Привет", принятый.ПрочитатьСтроку())
         принятый.ОтправитьМассивБайтов(New Byte() {1, 2, 3})
@@ -95,6 +96,8 @@ Public Class NetworkTests
         For Each т In {"x", "y"}
             Assert.Equal("цикл:" & т, Спросить(ПортСервера(сервер2), т))
         Next
+        ' A single accept still waiting ends quietly when the server stops.
+        сервер2.НачатьПринятиеСоединения()
         сервер2.Стоп()
     End Sub
 

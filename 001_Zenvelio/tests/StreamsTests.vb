@@ -48,6 +48,10 @@ Public Class StreamsTests
             m.УстановитьРазмер(5)
             Assert.Equal(New Byte() {9, 2, 3, 4, 5}, m.ЗакрытьИПолучитьДвоичныеДанные().Буфер)
         End Using
+        ' Создать empties an existing file.
+        Using s = МенеджерФайловыхПотоков.Создать(f)
+            Assert.Equal(0L, s.Размер())
+        End Using
         File.Delete(f)
 
         Using t = МенеджерФайловыхПотоков.СоздатьВременныйФайл()

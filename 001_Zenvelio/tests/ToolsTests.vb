@@ -81,6 +81,11 @@ Public Class ToolsTests
         Assert.Contains("<метка б> НЕ БУДЕТ ДОСТИГНУТА; метки", Ошибки)
         Dim Ош = Assert.Throws(Of Exception)(Sub() Т.ОжидаемЧто(3, "три", True).Меньше(2))
         Assert.EndsWith("Ожидали, что <3> МЕНЬШЕ <2>; три", Ош.Message)
+        ' A failed containment check throws its own message, logged once.
+        Ош = Assert.Throws(Of Exception)(Sub() Т.ОжидаемЧто("абв", "буква", True).Содержит("я"))
+        Assert.EndsWith("СОДЕРЖИТ (я).; буква", Ош.Message)
+        Assert.Throws(Of Exception)(Sub() Т.ПроверитьВхождение(New String() {"а"}, "я", "вхождение", True))
+        Assert.Equal(1, Т.Отчет(True).Split({"; вхождение"}, StringSplitOptions.None).Length - 1)
         Тестирование.Удалить("B1-метки")
     End Sub
 
@@ -137,6 +142,9 @@ Public Class ToolsTests
         Отменяемое.Отменить()
         Assert.Throws(Of AggregateException)(Sub() Отменяемое.ОжидатьЗавершения(10))
         Assert.Equal(СостояниеФоновогоЗадания.Отменено, Отменяемое.Состояние)
+        Dim Самоотмена = МенеджерФоновыхЗаданий.Выполнить(New ПроцедураCЧисломПараметров1(Sub(О) CType(О, ОтменаЗадания).Отменить()))
+        Assert.Throws(Of AggregateException)(Sub() Самоотмена.ОжидатьЗавершения(10))
+        Assert.Equal(СостояниеФоновогоЗадания.Отменено, Самоотмена.Состояние)
         Dim Ошибочное = МенеджерФоновыхЗаданий.Выполнить(New ПроцедураБезПараметров(Sub() Throw New InvalidOperationException("сбой")))
         Assert.Throws(Of AggregateException)(Sub() Ошибочное.ОжидатьЗавершения(10))
         Assert.Equal(СостояниеФоновогоЗадания.ЗавершеноАварийно, Ошибочное.Состояние)

@@ -48,6 +48,16 @@ Namespace System.Windows.Media.Imaging
         None = 2
     End Enum
 
+    Public NotInheritable Class FormatConvertedBitmap
+        Inherits BitmapSource
+        Public Sub New(source As BitmapSource, destinationFormat As Media.PixelFormat, destinationPalette As BitmapPalette, alphaThreshold As Double)
+            Throw Ошибка()
+        End Sub
+    End Class
+
+    Public NotInheritable Class BitmapPalette
+    End Class
+
     Public MustInherit Class BitmapFrame
         Inherits BitmapSource
         Public Shared Function Create(source As BitmapSource) As BitmapFrame
@@ -83,6 +93,19 @@ Namespace System.Windows.Media.Imaging
     Public NotInheritable Class WmpBitmapEncoder : Inherits BitmapEncoder
     End Class
 
+End Namespace
+
+Namespace System.Windows.Media
+    Public Structure PixelFormat
+    End Structure
+
+    Public NotInheritable Class PixelFormats
+        Public Shared ReadOnly Property Pbgra32 As PixelFormat
+            Get
+                Throw Imaging.Ошибка()
+            End Get
+        End Property
+    End Class
 End Namespace
 
 Namespace System.Windows.Interop

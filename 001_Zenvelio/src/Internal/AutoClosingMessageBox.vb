@@ -135,8 +135,8 @@ Namespace Internal
 
             If hWndMessageBox <> IntPtr.Zero Then
                 ' The window is found by the caption with the seconds suffix, so _caption must
-                ' stay equal to the caption the box was shown with.
-                NativeHelper.SendMessage(hWndMessageBox, &H82, IntPtr.Zero, IntPtr.Zero)
+                ' stay equal to the caption the box was shown with. WM_CLOSE asks the box to close.
+                NativeHelper.SendMessage(hWndMessageBox, &H10, IntPtr.Zero, IntPtr.Zero)
             End If
         End Sub
 
