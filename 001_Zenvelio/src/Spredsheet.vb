@@ -769,7 +769,7 @@ Public Class ТабличныйДокумент
         ' after the load succeeds.
         Dim old = m_Doc
         m_Doc = New SLDocument(ПолноеИмяФайла, ИмяЛиста)
-        old?.Dispose()
+        old.Dispose()
         ИспользуемоеИмяФайла = ПолноеИмяФайла
     End Sub
     <EnglishAlias("Read")>
@@ -778,7 +778,7 @@ Public Class ТабличныйДокумент
         ' because a stream has no name.
         Dim old = m_Doc
         m_Doc = New SLDocument(Поток, ИмяЛиста)
-        old?.Dispose()
+        old.Dispose()
         ИспользуемоеИмяФайла = ""
     End Sub
     <EnglishAlias("ReadFromStream")>
@@ -787,7 +787,7 @@ Public Class ТабличныйДокумент
         ' using the stream afterwards. The old document is released.
         Dim old = m_Doc
         m_Doc = New SLDocument(Поток, "")
-        old?.Dispose()
+        old.Dispose()
         If ЗакрыватьПоток Then Поток.Close()
     End Sub
     <EnglishAlias("WriteToStream")>
