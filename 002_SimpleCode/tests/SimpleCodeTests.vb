@@ -33,7 +33,7 @@ Public Class SimpleCodeTests
     End Sub
 
     <Fact>
-    Public Sub S1_ПрограммаДоходитДоКонца()
+    Public Sub ПрограммаДоходитДоКонца()
         ЗакрытьОкноСообщения()
         Dim Текст As String = Nothing
         Dim Поток As New Thread(Sub() Текст = Вывод(AddressOf PublicModule.Main, "конец" & vbLf))
@@ -53,7 +53,7 @@ Public Class SimpleCodeTests
     End Sub
 
     <Fact>
-    Public Sub S2_ФункцииМодуля()
+    Public Sub ФункцииМодуля()
         Dim d As Integer = 7
         Assert.Equal("7", IntegerByRef(d))
         Assert.Equal("8", OptionalInteger())
@@ -79,7 +79,7 @@ Public Class SimpleCodeTests
     End Sub
 
     <Fact>
-    Public Sub S2_ПотокСчитаетОвец()
+    Public Sub ПотокСчитаетОвец()
         Dim Текст = Вывод(Sub()
                               UseThread()
                               Thread.Sleep(2500)
@@ -89,7 +89,7 @@ Public Class SimpleCodeTests
     End Sub
 
     <Fact>
-    Public Sub S3_РусскийЯзык()
+    Public Sub РусскийЯзык()
         Assert.Equal("СтрокаІЇЄЁёіїє", New РусскийЯзыкЁ().СтрокаІЇЄЁёіїє)
         Dim ru As New РусскийЯзыкЁ(5)
         Assert.Equal("СтрокаІЇЄЁёіїє5", ru.СтрокаІЇЄЁёіїє)
@@ -115,12 +115,12 @@ Public Class SimpleCodeTests
     End Sub
 
     <Fact>
-    Public Sub S4_СобытияМодуля()
+    Public Sub СобытияМодуля()
         Assert.Equal("Important1" & vbLf & "Important2", Вывод(AddressOf Module5.Main5).Replace(vbCr, "").Trim())
     End Sub
 
     <Fact>
-    Public Sub S4_ЩелчокПоФормеВызываетТриОбработчика()
+    Public Sub ЩелчокПоФормеВызываетТриОбработчика()
         Dim Писатель As New StringWriter()
         Dim Слушатель As New TextWriterTraceListener(Писатель)
         Debug.Listeners.Add(Слушатель)
