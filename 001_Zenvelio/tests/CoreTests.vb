@@ -3,9 +3,9 @@ Imports System.Threading
 
 Public Class CoreTests
 
-    ' ---- A1 УниТип
+    ' ---- УниТип
     <Fact>
-    Public Sub A1_УниТипХранитПреобразуетСчитаетИВызывает()
+    Public Sub УниТипХранитПреобразуетСчитаетИВызывает()
         Dim a As УниТип = 2
         Dim s As УниТип = "12"
         Assert.Equal(5, CInt(a + New УниТип(3)))
@@ -17,7 +17,7 @@ Public Class CoreTests
     End Sub
 
     <Fact>
-    Public Sub A1_ДробныеНеОкругляютсяВАрифметикеИРавенстве()
+    Public Sub ДробныеНеОкругляютсяВАрифметикеИРавенстве()
         Assert.Equal(2.5, (New УниТип(1.5) + New УниТип(1)).Значение)
         Assert.Equal(1.0, (New УниТип(0.5) + New УниТип(0.5)).Значение)
         Assert.Equal(-0.5, (New УниТип(1.5) - New УниТип(2)).Значение)
@@ -27,7 +27,7 @@ Public Class CoreTests
     End Sub
 
     <Fact>
-    Public Sub A1_СравнениеХешИндексИОшибки()
+    Public Sub СравнениеХешИндексИОшибки()
         Assert.Equal(-1, New УниТип(1).CompareTo(2))
         Assert.Equal(1, New УниТип(3).CompareTo(New УниТип(2.5)))
         Dim set1 As New HashSet(Of УниТип) From {New УниТип(1), New УниТип()}
@@ -40,9 +40,9 @@ Public Class CoreTests
         Assert.Equal("Переполнение в операции вычитания.", ex.Message)
     End Sub
 
-    ' ---- A2 ОписаниеТипов
+    ' ---- ОписаниеТипов
     <Fact>
-    Public Sub A2_ОписаниеТиповПриводитЗначение()
+    Public Sub ОписаниеТиповПриводитЗначение()
         Dim стр As New ОписаниеТипов(, "Строка", , , New КвалификаторыСтроки(3, ДопустимаяДлина.Фиксированная))
         Assert.Equal("ab ", стр.ПривестиЗначение("ab").Значение)
         Dim чис As New ОписаниеТипов(, "ДВещ", , New КвалификаторыЧисла(5, 2, ДопустимыйЗнак.Неотрицательный))
@@ -55,7 +55,7 @@ Public Class CoreTests
     End Sub
 
     <Fact>
-    Public Sub A2_СписокИменТиповИКвалификаторЧисла()
+    Public Sub СписокИменТиповИКвалификаторЧисла()
         Dim оп As New ОписаниеТипов(, "Строка, Число", , New КвалификаторыЧисла(5, 2))
         Assert.Equal({GetType(String), GetType(Decimal)}, оп.Типы())
         Assert.Equal(999.99D, оп.ПривестиЗначение(1234.567D).Значение)
@@ -70,9 +70,9 @@ Public Class CoreTests
         Assert.Equal({GetType(Long)}, New ОписаниеТипов(, New УниТип(GetType(Long))).Типы())
     End Sub
 
-    ' ---- A3 Структура(Of T)
+    ' ---- Структура(Of T)
     <Fact>
-    Public Sub A3_СтруктураХранитЗначенияПоКлючам()
+    Public Sub СтруктураХранитЗначенияПоКлючам()
         Dim с As New Структура(Of Integer)("а, б", 1, 2)
         с.Вставить("а", 10)
         Assert.True(с.ПопыткаВставить("в", 3))
@@ -95,9 +95,9 @@ Public Class CoreTests
         Assert.Throws(Of Exception)(Sub() с.Удалить("нет"))
     End Sub
 
-    ' ---- A4 Стек
+    ' ---- Стек
     <Fact>
-    Public Sub A4_СтекДобавляетПроверяетИзвлекает()
+    Public Sub СтекДобавляетПроверяетИзвлекает()
         Dim с As New Стек
         с.Добавить(1)
         с.Добавить("два")
@@ -108,18 +108,18 @@ Public Class CoreTests
         Assert.Equal(0, с.Количество())
     End Sub
 
-    ' ---- A5 СравнениеЗначений
+    ' ---- СравнениеЗначений
     <Fact>
-    Public Sub A5_СравнениеЗначений()
+    Public Sub СравнениеЗначенийУпорядочивает()
         Dim ср As New СравнениеЗначений
         Assert.Equal(-1, ср.Сравнить(1, 2))
         Assert.Equal(0, ср.Сравнить("а", "а"))
         Assert.True(ср.Сравнить(New Date(2024, 1, 2), New Date(2024, 1, 1)) > 0)
     End Sub
 
-    ' ---- A6 УникальныйИдентификатор
+    ' ---- УникальныйИдентификатор
     <Fact>
-    Public Sub A6_УникальныйИдентификатор()
+    Public Sub УникальныйИдентификаторРавенствоИСравнение()
         Const s As String = "0f8fad5b-d9cb-469f-a165-70867728950e"
         Dim u As New УникальныйИдентификатор(s)
         Assert.Equal(s, u.ToString())
@@ -133,9 +133,9 @@ Public Class CoreTests
         Assert.NotEqual(0, u.CompareTo(New УникальныйИдентификатор()))
     End Sub
 
-    ' ---- A7 Реестр
+    ' ---- Реестр
     <Fact>
-    Public Sub A7_РеестрСоздаетЧитаетПишетУдаляет()
+    Public Sub РеестрСоздаетЧитаетПишетУдаляет()
         Dim имя As String = "Software\ZenvelioTest" & Guid.NewGuid().ToString("N")
         Dim корень = Реестр.ПолучитьКорневойКлюч(Реестр.КорневыеКлючи.CurrentUser)
         Using к = корень.СоздатьКлюч(имя, True)
@@ -158,9 +158,9 @@ Public Class CoreTests
         Assert.Null(Реестр.ПолучитьКлюч(Реестр.КорневыеКлючи.CurrentUser, имя).Ключ)
     End Sub
 
-    ' ---- A8 Таймер
+    ' ---- Таймер
     <Fact>
-    Public Sub A8_ТаймерТикаетДоОстановки()
+    Public Sub ТаймерТикаетДоОстановки()
         Dim тиков As Integer = 0
         Using т As New Таймер
             AddHandler т.Тик, Sub() Interlocked.Increment(тиков)
@@ -179,9 +179,9 @@ Public Class CoreTests
         End Using
     End Sub
 
-    ' ---- A9 ПеречислительРяд, ПеречислительРяд64, ПеречислительРядТ
+    ' ---- ПеречислительРяд, ПеречислительРяд64, ПеречислительРядТ
     <Fact>
-    Public Sub A9_РядыПеречисляютсяСчитаютсяИСодержат()
+    Public Sub РядыПеречисляютсяСчитаютсяИСодержат()
         Dim р As New ПеречислительРяд(1, 10, 3, Function(i) i * i)
         Assert.Equal({1, 16, 49, 100}, р.ToArray())
         Assert.Equal(4, р.Count)
@@ -195,7 +195,7 @@ Public Class CoreTests
     End Sub
 
     <Fact>
-    Public Sub A9_ПустойРядИИсключениеКонцаСОтрицательнымШагом()
+    Public Sub ПустойРядИИсключениеКонцаСОтрицательнымШагом()
         Assert.Equal(0, New ПеречислительРяд(5, 1, 1).Count)
         Assert.Equal(0, New ПеречислительРяд(5, 4, 2).Count)
         Assert.Empty(New List(Of Integer)(New ПеречислительРяд(5, 1, 1)))
@@ -212,7 +212,7 @@ Public Class CoreTests
         End Try
     End Sub
 
-    ' ---- A10 ЧтениеJSON
+    ' ---- ЧтениеJSON
     Private Shared Function Лексемы(ч As ЧтениеJSON) As String
         Dim res As New List(Of String)
         Using ч
@@ -224,7 +224,7 @@ Public Class CoreTests
     End Function
 
     <Fact>
-    Public Sub A10_ЧтениеJSONИзСтрокиПотокаИФайла()
+    Public Sub ЧтениеJSONИзСтрокиПотокаИФайла()
         Const json As String = "{""а"":[1,2.5,""ё""],""б"":true,""в"":null}"
         Dim ожид As String = Лексемы(New ЧтениеJSON(json))
         Assert.Equal("НачалоОбъекта=;ИмяСвойства=а;НачалоМассива=;ЦелоеЧисло=1;ВещественноеЧисло=2.5;Строка=ё;" &

@@ -24,8 +24,8 @@ Public Class DataTests
     End Function
 
     <Fact>
-    Public Sub F1_ТабличныйДокумент_ЗаписьИЧтение()
-        Dim Файл = IO.Path.Combine(IO.Path.GetTempPath(), "issue8_f1_" & Guid.NewGuid.ToString("N") & ".xlsx")
+    Public Sub ТабличныйДокумент_ЗаписьИЧтение()
+        Dim Файл = IO.Path.Combine(IO.Path.GetTempPath(), "zenvelio_" & Guid.NewGuid.ToString("N") & ".xlsx")
         Using Док As New ТабличныйДокумент()
             Assert.True(Док.ПереименоватьЛист(Док.ТекущийЛист, "Данные"))
             Assert.True(Док.УстановитьЗначениеЯчейки("A1", 42))
@@ -84,7 +84,7 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub F1_АдресОбластиПоИменамA1()
+    Public Sub АдресОбластиПоИменамA1()
         Dim Док As New ТабличныйДокумент()
         Assert.Equal("R1C1:R3C2", Док.ПолучитьАдресОбласти("A1", "B3"))
         Assert.Equal("B2:C5", Док.ПолучитьАдресОбласти("R2C2", "C5", False))
@@ -106,7 +106,7 @@ Public Class DataTests
     <InlineData(БД.ТипыСУБД.sqlite)>
     <InlineData(БД.ТипыСУБД.MySQL)>
     <InlineData(БД.ТипыСУБД.PostgreSQL)>
-    Public Sub F2_ЗапросСПараметрами(Тип As БД.ТипыСУБД)
+    Public Sub ЗапросСПараметрами(Тип As БД.ТипыСУБД)
         Dim Соединение As New БД.Соединение(Тип, СтрокаСоединения(Тип))
         Try
             Dim Запрос As New БД.Запрос(Соединение)

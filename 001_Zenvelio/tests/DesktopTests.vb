@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports WeifenLuo.WinFormsUI.Docking
 
 ''' <summary>
-''' Desktop jobs G1–G10 under Xvfb. A test starts the application on an STA thread and drives the
+''' Desktop tests under Xvfb. A test starts the application on an STA thread and drives the
 ''' main window from ПослеНачалаРаботыСистемы; dialogs are answered by a timer, as a user would.
 ''' </summary>
 Public Class DesktopTests
@@ -97,7 +97,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G1_StartShowsWindowRunsHooksInOrderAndAsksBeforeClosing()
+    Public Sub StartShowsWindowRunsHooksInOrderAndAsksBeforeClosing()
         Dim Вопросы As New List(Of String)
         Dim Состав As String = ""
         Dim п = Запустить(Sub(пр)
@@ -118,7 +118,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G2_CaptionIsReadAndSetWhileTheWindowExists()
+    Public Sub CaptionIsReadAndSetWhileTheWindowExists()
         Assert.Throws(Of Exception)(Function() ОбычноеПриложение.ПолучитьЗаголовокПриложения())
         Dim Заголовок As String = Nothing
         Запустить(Sub(пр)
@@ -130,7 +130,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G3_MessageBoxOfEachKind()
+    Public Sub MessageBoxOfEachKind()
         Dim Заголовки As New List(Of String)
         Запустить(Sub(пр)
                       For Each Вид As ВидыПредупреждения In [Enum].GetValues(GetType(ВидыПредупреждения))
@@ -145,7 +145,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G4_StatusBarAndMessagesPanel()
+    Public Sub StatusBarAndMessagesPanel()
         Dim Итог As New List(Of String)
         Запустить(Sub(пр)
                       Dim Окно = пр.ГлавноеОкно
@@ -178,7 +178,7 @@ Public Class DesktopTests
     End Function
 
     <Fact>
-    Public Sub G5_CommandBarsEventsAndUserInterrupt()
+    Public Sub CommandBarsEventsAndUserInterrupt()
         Dim Итог As New List(Of String)
         For Each Запуск In {1, 2}
             Запустить(Sub(пр)
@@ -196,7 +196,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G6_MainWindowCommands()
+    Public Sub MainWindowCommands()
         Dim Итог As New List(Of String)
         Dim Вопросы As New List(Of String)
         Запустить(Sub(пр)
@@ -251,7 +251,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G7_FontDialogReturnsFontAndColour()
+    Public Sub FontDialogReturnsFontAndColour()
         Dim Итог As New List(Of String)
         ВПотоке(Sub()
                     Dim Заголовки As New List(Of String)
@@ -268,7 +268,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G8_RegexTesterModelessAndModal()
+    Public Sub RegexTesterModelessAndModal()
         Dim Итог As New List(Of String)
         ВПотоке(Sub()
                     Dim Заголовки As New List(Of String)
@@ -290,7 +290,7 @@ Public Class DesktopTests
     End Sub
 
     <Fact>
-    Public Sub G9_ClipboardTextImageFilesDataAndClear()
+    Public Sub ClipboardTextImageFilesDataAndClear()
         Dim Итог As New List(Of String)
         ВПотоке(Sub()
                     БуферОбмена.УстановитьТекст("текст")
@@ -322,7 +322,7 @@ Public Class DesktopTests
     End Function
 
     <Fact>
-    Public Sub G10_CursorsStockFromStreamAndFile()
+    Public Sub CursorsStockFromStreamAndFile()
         Dim Путь = IO.Path.GetTempFileName()
         IO.File.WriteAllBytes(Путь, ФайлКурсора())
         Dim Итог As New List(Of String)

@@ -1,6 +1,6 @@
 Imports System.IO
 
-' The file system class ФС and the file storage ХранилищеФайлов (jobs D1-D7).
+' The file system class ФС and the file storage ХранилищеФайлов.
 Public Class FilesTests
 
     Private Shared ReadOnly S As String = Path.DirectorySeparatorChar
@@ -23,7 +23,7 @@ Public Class FilesTests
     End Class
 
     <Fact>
-    Public Sub D1_CopyMoveDeleteFilesAndFolders()
+    Public Sub CopyMoveDeleteFilesAndFolders()
         Dim root = NewDir(), src = Path.Combine(root, "src"), dst = Path.Combine(root, "dst")
         Assert.True(ФС.СоздатьКаталог(Path.Combine(src, "sub")))
         File.WriteAllText(Path.Combine(src, "a.txt"), "A")
@@ -65,7 +65,7 @@ Public Class FilesTests
     End Sub
 
     <Fact>
-    Public Sub D2_ExistenceEmptinessAndMasks()
+    Public Sub ExistenceEmptinessAndMasks()
         Dim root = NewDir()
         Assert.True(ФС.КаталогПустой(root))
         Directory.CreateDirectory(Path.Combine(root, "only"))
@@ -91,7 +91,7 @@ Public Class FilesTests
     End Sub
 
     <Fact>
-    Public Sub D3_DrivesFoldersFilesAndSpecialFolders()
+    Public Sub DrivesFoldersFilesAndSpecialFolders()
         Dim root = NewDir()
         Directory.CreateDirectory(Path.Combine(root, "a", "deep"))
         Directory.CreateDirectory(Path.Combine(root, "b"))
@@ -125,7 +125,7 @@ Public Class FilesTests
     End Sub
 
     <Fact>
-    Public Sub D4_TextFilesWholeAndByLine()
+    Public Sub TextFilesWholeAndByLine()
         Dim root = NewDir(), f = Path.Combine(root, "t.txt"), nl = Environment.NewLine
         Assert.True(ФС.ЗаписатьТекст(f, "a" & nl & "b" & nl))
         Assert.Equal("a" & nl & "b" & nl, ФС.ПрочитатьТекст(f))
@@ -147,7 +147,7 @@ Public Class FilesTests
     End Sub
 
     <Fact>
-    Public Sub D5_TemporaryFiles()
+    Public Sub TemporaryFiles()
         Assert.True(ФС.КаталогВременныхФайлов().EndsWith(S))
         Assert.True(Directory.Exists(ФС.КаталогВременныхФайлов()))
         Dim t = ФС.ПолучитьИмяВременногоФайла()
@@ -162,7 +162,7 @@ Public Class FilesTests
     End Sub
 
     <Fact>
-    Public Sub D6_PathsAndLastError()
+    Public Sub PathsAndLastError()
         Dim p = S & "home" & S & "u" & S & "a.txt"
         Assert.Equal("x" & S & "y" & S & "z", ФС.ОбъединитьПути("x", "y", "z"))
         Assert.Equal("x" & S & "y", ФС.ОбъединитьПути("x", "y"))
@@ -195,7 +195,7 @@ Public Class FilesTests
     End Sub
 
     <Fact>
-    Public Sub D7_FilesStorage()
+    Public Sub FilesStorage()
         For Each Монопольно In {True, False}
             Dim root = NewDir(), db = Path.Combine(root, "store.fdb"), src = Path.Combine(root, "in.txt")
             File.WriteAllText(src, "file")

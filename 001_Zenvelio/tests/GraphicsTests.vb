@@ -4,7 +4,7 @@ Imports System.IO
 Public Class GraphicsTests
 
     Private Shared Function ВременныйФайл(Имя As String, Данные As Byte()) As String
-        Dim Путь As String = Path.Combine(Path.GetTempPath(), "issue5_" & Guid.NewGuid().ToString("N") & Имя)
+        Dim Путь As String = Path.Combine(Path.GetTempPath(), "zenvelio_" & Guid.NewGuid().ToString("N") & Имя)
         File.WriteAllBytes(Путь, Данные)
         Return Путь
     End Function
@@ -14,7 +14,7 @@ Public Class GraphicsTests
     End Function
 
     <Fact>
-    Sub C1_Цвета()
+    Sub ЦветаПереводятсяМеждуМоделями()
         Dim Красный As Цвет = Цвета.FromHtml("#FF0000")
         Assert.Equal("255,0,0", RGB(Красный))
         Assert.Equal("#0A0B0C", Цвета.ToHtml(New Цвет(10, 11, 12)))
@@ -49,7 +49,7 @@ Public Class GraphicsTests
     End Sub
 
     <Fact>
-    Sub C2_ФигурыИЗначения()
+    Sub ФигурыИЗначения()
         Dim т As New Треугольник(New Точка(0, 0), New Точка(4, 0), New Точка(0, 3))
         Assert.Equal({3, 3}, {т.ЧислоТочек, т.ЧислоЛиний})
         т.Верх(2) = 6
@@ -74,7 +74,7 @@ Public Class GraphicsTests
     End Sub
 
     <Fact>
-    Sub C2_ПреобразованияБезПотерь()
+    Sub ПреобразованияБезПотерь()
         ' Widening Точка -> Windows.Point keeps the Double; Отступы.Размер is (Горизонтальные; Вертикальные) as Padding.Size.
         Dim wp As System.Windows.Point = New Точка(0.1, 0.2)
         Assert.Equal(New System.Windows.Point(0.1, 0.2), wp)
@@ -113,7 +113,7 @@ Public Class GraphicsTests
     End Function
 
     <Fact>
-    Sub C4_МетаданныеКартинки()
+    Sub МетаданныеКартинкиЧитаютсяИзJpeg()
         Dim м As New МетаданныеКартинки(JpegСДатой("2020:01:02 03:04:05"))
         Assert.Equal(New Date(2020, 1, 2, 3, 4, 5), м.ПолучитьДатуСозданияКартинки())
         Assert.Equal("2020:01:02 03:04:05", м.ПолучитьЭлемент("Date/Time Digitized").Описание)
@@ -136,7 +136,7 @@ Public Class GraphicsTests
     End Function
 
     <Fact>
-    Sub C5_МетаданныеМедиафайла()
+    Sub МетаданныеМедиафайлаЗаписываютсяИЧитаются()
         Dim Путь As String = Wav()
         Dim м As New МетаданныеМедиафайла(Путь)
         Assert.True(м.ВозможнаЗапись)
@@ -170,7 +170,7 @@ Public Class GraphicsTests
     End Sub
 
     <Fact>
-    Sub C6_Речь()
+    Sub РечьПроизноситВФайлИВыбираетГолос()
         Using с As New Речь.Синтезатор()
             ' A new synthesizer speaks English.
             Assert.Equal("en", с.Голос.Культура.TwoLetterISOLanguageName)
@@ -178,7 +178,7 @@ Public Class GraphicsTests
             Assert.Equal({"Russian"}, с.ПолучитьИменаГолосов("ru_RU"))
             с.ВыбратьГолос("Russian")
             Assert.Equal("ru", с.Голос.Культура.Name)
-            Dim Путь As String = Path.Combine(Path.GetTempPath(), "issue5_" & Guid.NewGuid().ToString("N") & ".wav")
+            Dim Путь As String = Path.Combine(Path.GetTempPath(), "zenvelio_" & Guid.NewGuid().ToString("N") & ".wav")
             с.SetOutputToWaveFile(Путь)
             с.Произнести("Привет, мир", True)
             с.SetOutputToNull()
@@ -210,7 +210,7 @@ Public Class GraphicsTests
     End Sub
 
     <Fact>
-    Sub C6_Речь_ФорматыИСловарь()
+    Sub Речь_ФорматыИСловарь()
         Using с As New Речь.Синтезатор()
             Assert.ThrowsAny(Of ArgumentException)(Sub() с.ВыбратьГолос("Нет такого голоса"))
             ' Raw PCM in the asked format: 8 kHz, 8 bit, stereo is 16000 bytes a second, two equal channels.
@@ -239,13 +239,13 @@ Public Class GraphicsTests
     End Sub
 
     <Fact>
-    Sub C3_Картинка()
+    Sub КартинкаЭффектЗаписьИДвоичныеДанные()
         Using К As Картинка = Залитая(3, 2, Color.FromArgb(10, 20, 30))
             Assert.Equal(ТипКартинки.Bitmap, К.Тип)
             Assert.Equal(3.0, К.Размер.Ширина)
             К.ЭффектНегатив()
             Assert.Equal("245,235,225", Пиксель(К, 2, 1))
-            Dim Путь As String = Path.Combine(Path.GetTempPath(), "issue5_" & Guid.NewGuid().ToString("N") & ".png")
+            Dim Путь As String = Path.Combine(Path.GetTempPath(), "zenvelio_" & Guid.NewGuid().ToString("N") & ".png")
             К.Записать(Путь)
             Using Поток As New FileStream(Путь, FileMode.Open), К2 As New Картинка(Поток)
                 Assert.Equal("245,235,225", Пиксель(К2, 0, 0))
@@ -256,7 +256,7 @@ Public Class GraphicsTests
     End Sub
 
     <Fact>
-    Sub C3_Эффекты_СтрокиИКаналы()
+    Sub Эффекты_СтрокиИКаналы()
         ' 1 x 3 in 24 bpp has a row of 3 bytes plus 1 byte of padding: every row must get the same colour.
         Using К As Картинка = Залитая(1, 3, Color.Black)
             К.ЭффектНаложениеЦвета(New Цвет(0, 0, 100))
@@ -283,7 +283,7 @@ Public Class GraphicsTests
     End Sub
 
     <Fact>
-    Sub C3_КартинкаИзPNM()
+    Sub КартинкаИзPNM()
         Dim Заголовок As Byte() = System.Text.Encoding.ASCII.GetBytes("P6" & vbLf & "# c" & vbLf & "2 1" & vbLf & "255" & vbLf)
         Dim Путь As String = ВременныйФайл(".ppm", Заголовок.Concat({CByte(255), CByte(0), CByte(0), CByte(0), CByte(0), CByte(255)}).ToArray())
         Using К As New Картинка(Путь)

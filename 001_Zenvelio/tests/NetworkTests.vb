@@ -32,7 +32,7 @@ Public Class NetworkTests
     End Sub
 
     <Fact>
-    Public Sub E1_TcpServerAcceptsAndClientExchanges()
+    Public Sub TcpServerAcceptsAndClientExchanges()
         Dim сервер As New TCPСервер(Loopback, 0)
         сервер.Старт()
         Dim порт = ПортСервера(сервер)
@@ -134,7 +134,7 @@ H.authorizer = DummyAuthorizer()
 H.authorizer.add_user('user', 'pass', sys.argv[2])
 FTPServer(('127.0.0.1', int(sys.argv[1])), H).serve_forever()
 "
-        Public ReadOnly Корень As String = Path.Combine(Path.GetTempPath(), "issue7ftp" & Guid.NewGuid().ToString("N"))
+        Public ReadOnly Корень As String = Path.Combine(Path.GetTempPath(), "zenvelio_ftp" & Guid.NewGuid().ToString("N"))
         Public ReadOnly Порт As Integer = СвободныйПорт()
         Public ReadOnly Время As New Date(2021, 3, 4, 5, 6, 7, DateTimeKind.Utc)
         Private ReadOnly _процесс As Process
@@ -173,7 +173,7 @@ FTPServer(('127.0.0.1', int(sys.argv[1])), H).serve_forever()
     End Class
 
     <Fact>
-    Public Sub E2_FtpListingGivesEntries()
+    Public Sub FtpListingGivesEntries()
         Using сервер As New FtpServer()
             Dim файлы = сервер.Соединение().ПолучитьСписокФайлов("/")
             Assert.Equal(2, файлы.Count)
@@ -234,7 +234,7 @@ FTPServer(('127.0.0.1', int(sys.argv[1])), H).serve_forever()
     End Function
 
     <Fact>
-    Public Sub E3_HttpResponseGivesStatusHeadersAndBody()
+    Public Sub HttpResponseGivesStatusHeadersAndBody()
         Dim адрес As String = Nothing
         Dim сервер = ЗапуститьHttp(адрес)
         Dim файл = Path.GetTempFileName()

@@ -13,9 +13,9 @@ Public Class NeuralTests
         Return New МногослойныйПерцептрон(2, {4}, 1, 0.5, 0.5, Генератор, New Сигмоид())
     End Function
 
-    ' H1: XOR is learned; outputs for the four inputs fall on the right side of 0.5.
+    ' XOR is learned; outputs for the four inputs fall on the right side of 0.5.
     <Fact>
-    Public Sub H1_ПерцептронОбучаетсяXOR()
+    Public Sub ПерцептронОбучаетсяXOR()
         Dim Набор = {Сет(0, 0, 0), Сет(0, 1, 1), Сет(1, 0, 1), Сет(1, 1, 0)}
         Dim Сеть1 = Сеть(7)
         Сеть1.Тренировать(Набор, 20000, 0.01)
@@ -36,9 +36,9 @@ Public Class NeuralTests
         Assert.NotEqual(Сеть(3).Вычислить(Вход)(0), Сеть(4).Вычислить(Вход)(0))
     End Sub
 
-    ' H2: values at 0, derivatives against a difference quotient, output ranges.
+    ' Values at 0, derivatives against a difference quotient, output ranges.
     <Fact>
-    Public Sub H2_ФункцииАктивации()
+    Public Sub ФункцииАктивацииЗначенияИПроизводные()
         Dim Функции As БазоваяФункцияАктивации() = {New Сигмоид(), New БиполярныйСигмоид(), New ГиперболическийТангенс(),
             New Линейная(0.5), New ИзменяемыйСигмоид(2.0, New ДиапазонЗначений(-3, 5))}
         Dim ВЦентре = {0.5, 0, 0, 0, 1}

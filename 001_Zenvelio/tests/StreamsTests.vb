@@ -1,10 +1,10 @@
 Imports System.IO
 
-' Job B4: file streams from МенеджерФайловыхПотоков, Поток and ПотокВПамяти.
+' File streams from МенеджерФайловыхПотоков, Поток and ПотокВПамяти.
 Public Class StreamsTests
 
     <Fact>
-    Public Sub B4_FileAndMemoryStreams()
+    Public Sub FileAndMemoryStreams()
         Dim f = Path.Combine(Path.GetTempPath(), "zv4_" & Guid.NewGuid().ToString("N") & ".bin")
         Using s = МенеджерФайловыхПотоков.Создать(f)
             s.Записать(New ДвоичныеДанные(New Byte() {1, 2, 3}), 0, 3)
@@ -65,7 +65,7 @@ Public Class StreamsTests
     End Sub
 
     <Fact>
-    Public Sub B4_MemoryStreamOverExistingBytes()
+    Public Sub MemoryStreamOverExistingBytes()
         ' Closing into binary data works for every source of bytes.
         Assert.Equal(New Byte() {1, 2}, New ПотокВПамяти(New ДвоичныеДанные(New Byte() {1, 2})).ЗакрытьИПолучитьДвоичныеДанные().Буфер)
         Dim ro As New БуферДвоичныхДанных(New Byte() {3}) With {.ТолькоЧтение = True}
@@ -84,7 +84,7 @@ Public Class StreamsTests
     End Sub
 
     <Fact>
-    Public Sub B4_ClosingAWrapperClosesTheStream()
+    Public Sub ClosingAWrapperClosesTheStream()
         Dim m As New ПотокВПамяти(New Byte() {1, 2, 3})
         Dim p = m.ПолучитьПотокТолькоДляЧтения()
         Using r As New StreamReader(p)

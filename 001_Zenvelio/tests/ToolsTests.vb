@@ -4,11 +4,11 @@ Imports Microsoft.Win32
 
 Public Class ToolsTests
 
-    ' B1: named test, direct and fluent checks, labels, a timed interval, both reports, report into a stream.
+    ' Named test, direct and fluent checks, labels, a timed interval, both reports, report into a stream.
     <Fact>
-    Public Sub B1_Тестирование_ПроверкиМеткиИнтервалыОтчет()
-        Dim Т = Тестирование.Добавить("B1")
-        Assert.Same(Т, Тестирование.Получить("B1"))
+    Public Sub Тестирование_ПроверкиМеткиИнтервалыОтчет()
+        Dim Т = Тестирование.Добавить("Проверки")
+        Assert.Same(Т, Тестирование.Получить("Проверки"))
         Т.ПроверитьИстину(1 < 2)
         Т.ПроверитьРавенство(2, 3, "разные")
         Т.ОжидаемЧто(5).Не().Равно(4).Больше(1).Между(1, 9)
@@ -18,22 +18,22 @@ Public Class ToolsTests
         Т.ПроверитьИнтервал("и", 0.01D, 10D)
         Dim Весь = Тестирование.Отчет()
         Assert.True(Т.Провален)
-        Assert.Contains("[ПРОВАЛЕНО] Тест <B1>", Весь)
+        Assert.Contains("[ПРОВАЛЕНО] Тест <Проверки>", Весь)
         Assert.Contains("ИНТЕРВАЛ: Время интервала и = ", Весь)
-        Assert.Equal("[ПРОВАЛЕНО] Тест <B1> провален !!!" & Environment.NewLine & vbTab & "2: ОШИБКА: Ожидали, что <2> РАВНО <3>; разные", Т.Отчет(True))
+        Assert.Equal("[ПРОВАЛЕНО] Тест <Проверки> провален !!!" & Environment.NewLine & vbTab & "2: ОШИБКА: Ожидали, что <2> РАВНО <3>; разные", Т.Отчет(True))
         Dim Данные = Т.ЗаписатьВПотокВПамяти().ЗакрытьИПолучитьДвоичныеДанные()
         Assert.Equal(Т.Отчет(), Encoding.UTF8.GetString(Данные.Буфер).TrimStart(ChrW(&HFEFF)))
-        Тестирование.Удалить("B1")
+        Тестирование.Удалить("Проверки")
     End Sub
 
     ' Errors-only report keeps error lines numbered or not, with a time stamp, and drops interval lines.
     <Fact>
-    Public Sub B1_ОтчетТолькоОшибки_НумерацияИШтамп()
-        Dim Т = Тестирование.Добавить("B1-отчет")
+    Public Sub ОтчетТолькоОшибки_НумерацияИШтамп()
+        Dim Т = Тестирование.Добавить("Проверки-отчет")
         Try
             Т.ПроверитьРавенство(1, 1)
             Assert.Equal("", Т.Отчет(True))
-            Assert.Equal("[OK] Тест <B1-отчет> пройден.", Т.Отчет())
+            Assert.Equal("[OK] Тест <Проверки-отчет> пройден.", Т.Отчет())
             Тестирование.АвтоНумерацияПроверок = False
             Т.ПроверитьЛожь(True)
             Тестирование.ШтампВремени = True
@@ -46,14 +46,14 @@ Public Class ToolsTests
         Finally
             Тестирование.АвтоНумерацияПроверок = True
             Тестирование.ШтампВремени = False
-            Тестирование.Удалить("B1-отчет")
+            Тестирование.Удалить("Проверки-отчет")
         End Try
     End Sub
 
     ' Interval bounds pass inside [lower, upper] and fail outside; an unknown interval is an error.
     <Fact>
-    Public Sub B1_ПроверитьИнтервал_Границы()
-        Dim Т = Тестирование.Добавить("B1-интервал")
+    Public Sub ПроверитьИнтервал_Границы()
+        Dim Т = Тестирование.Добавить("Проверки-интервал")
         Т.НачатьИнтервал("и") : Thread.Sleep(30) : Т.ЗакончитьИнтервал("и")
         Т.ПроверитьИнтервал("и", 0D, 60D)
         Т.ПроверитьИнтервал("и", НижняяГраницаВСекундах:=0.001D)
@@ -66,13 +66,13 @@ Public Class ToolsTests
         Assert.Contains("> МЕНЬШЕ ИЛИ РАВНО 0.001; вне", Ошибки)
         Assert.Contains("не существующим именем нет; без имени", Ошибки)
         Assert.Throws(Of Exception)(Sub() Т.ПродолжитьИнтервал("нет"))
-        Тестирование.Удалить("B1-интервал")
+        Тестирование.Удалить("Проверки-интервал")
     End Sub
 
     ' Labels: an expected label not reached and an unexpected one reached both fail; ВызыватьИсключение throws.
     <Fact>
-    Public Sub B1_Метки_И_Исключение()
-        Dim Т = Тестирование.Добавить("B1-метки")
+    Public Sub Метки_И_Исключение()
+        Dim Т = Тестирование.Добавить("Проверки-метки")
         Т.ОжидаемМетку("а") : Т.НеОжидаемМетку("б") : Т.Метка("б") : Т.Метка("б")
         Assert.Equal(2, Т.СчетчикНеОжидаемойМетки("б"))
         Т.ПроверитьМетки("метки")
@@ -86,14 +86,14 @@ Public Class ToolsTests
         Assert.EndsWith("СОДЕРЖИТ (я).; буква", Ош.Message)
         Assert.Throws(Of Exception)(Sub() Т.ПроверитьВхождение(New String() {"а"}, "я", "вхождение", True))
         Assert.Equal(1, Т.Отчет(True).Split({"; вхождение"}, StringSplitOptions.None).Length - 1)
-        Тестирование.Удалить("B1-метки")
+        Тестирование.Удалить("Проверки-метки")
     End Sub
 
     ' Содержит with a string looks for a substring, or for the string in a checked collection;
     ' an encoding set as a КодировкаТекста value is used for the stream.
     <Fact>
-    Public Sub B1_СодержитСтроку_КодировкаПеречислением()
-        Dim Т = Тестирование.Добавить("B1-содержит")
+    Public Sub СодержитСтроку_КодировкаПеречислением()
+        Dim Т = Тестирование.Добавить("Проверки-содержит")
         Т.ОжидаемЧто("привет").Содержит("ив")
         Т.ОжидаемЧто(New String() {"а", "б"}).Содержит("б")
         Assert.False(Т.Провален)
@@ -103,12 +103,12 @@ Public Class ToolsTests
         Dim Поток As New IO.MemoryStream
         Т.ЗаписатьВПоток(Поток)
         Assert.Equal(Т.Отчет(), Encoding.Unicode.GetString(Поток.ToArray()).TrimStart(ChrW(&HFEFF)))
-        Тестирование.Удалить("B1-содержит")
+        Тестирование.Удалить("Проверки-содержит")
     End Sub
 
-    ' B2: a job with parameters returns a value; listed by a filter, found by id, waited, removed.
+    ' A job with parameters returns a value; listed by a filter, found by id, waited, removed.
     <Fact>
-    Public Sub B2_ФоновоеЗадание_РезультатСписокУдаление()
+    Public Sub ФоновоеЗадание_РезультатСписокУдаление()
         Dim Ключ = Guid.NewGuid().ToString()
         Dim J = МенеджерФоновыхЗаданий.Выполнить(New Func(Of ОтменаЗадания, Object, Object, Object)(Function(О, a, b) a * b), New Object() {6, 7}, Ключ)
         J.ОжидатьЗавершения(10)
@@ -126,9 +126,9 @@ Public Class ToolsTests
         Assert.Empty(МенеджерФоновыхЗаданий.ПолучитьФоновыеЗадания(Отбор))
     End Sub
 
-    ' B2: a job that checks ОтменаЗадания stops when cancelled; a failing job reports its error.
+    ' A job that checks ОтменаЗадания stops when cancelled; a failing job reports its error.
     <Fact>
-    Public Sub B2_ФоновоеЗадание_ОтменаИОшибка()
+    Public Sub ФоновоеЗадание_ОтменаИОшибка()
         Dim Отменяемое = МенеджерФоновыхЗаданий.Выполнить(New ПроцедураCЧисломПараметров1(
             Sub(О)
                 Do
@@ -172,7 +172,7 @@ Public Class ToolsTests
     ' Parameters from a Массив reach a fixed-arity procedure after Отмена; filters by name, method and id;
     ' waiting for any returns while another job still runs, and a running job is not removed.
     <Fact>
-    Public Sub B2_ПараметрыОтборОжиданиеЛюбого()
+    Public Sub ПараметрыОтборОжиданиеЛюбого()
         Dim Имя = Guid.NewGuid().ToString()
         Dim Получено As Object() = Nothing
         Dim Параметры As New Массив
@@ -198,9 +198,9 @@ Public Class ToolsTests
         Долгое.ОжидатьЗавершения(10)
     End Sub
 
-    ' B3: versions, memory, platform, user, drives, uptime, paths, environment, processor and the ids.
+    ' Versions, memory, platform, user, drives, uptime, paths, environment, processor and the ids.
     <Fact>
-    Public Sub B3_СистемнаяИнформация()
+    Public Sub СистемнаяИнформацияОМашине()
         Dim СИ As New СистемнаяИнформация
         Assert.StartsWith("version " & Environment.OSVersion.Version.Major & ".", СИ.ВерсияОС)
         Assert.Equal(GetType(СистемнаяИнформация).Assembly.GetName().Version.ToString(), СИ.ВерсияБиблиотеки)
@@ -211,9 +211,9 @@ Public Class ToolsTests
         Assert.EndsWith("\" & Environment.UserName, СИ.ПользовательОС)
         Assert.NotEmpty(СИ.ИменаЛогическихДисков)
         Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), СИ.ПолучитьПутьПапки("MyDocuments"))
-        СИ.УстановитьПеременнуюСреды("ZENVELIO_B3", "да")
-        Assert.Equal("да", СИ.ПолучитьПеременнуюСреды("ZENVELIO_B3"))
-        Assert.Equal("да", СИ.ПеременныеСреды()("ZENVELIO_B3"))
+        СИ.УстановитьПеременнуюСреды("ZENVELIO_TEST", "да")
+        Assert.Equal("да", СИ.ПолучитьПеременнуюСреды("ZENVELIO_TEST"))
+        Assert.Equal("да", СИ.ПеременныеСреды()("ZENVELIO_TEST"))
         Dim Модель = IO.File.ReadAllLines("/proc/cpuinfo").First(Function(s) s.StartsWith("vendor_id")).Split(":"c)(1).Trim()
         Assert.StartsWith(Модель & " ", СИ.Процессор)
         Assert.EndsWith(" MHz; ", СИ.Процессор)
@@ -225,7 +225,7 @@ Public Class ToolsTests
 
     ' The default browser command follows the per-user ProgId to its open command.
     <Fact>
-    Public Sub B3_ПрограммаПросмотра_ИзРеестра()
+    Public Sub ПрограммаПросмотра_ИзРеестра()
         Dim ProgId = "Zenvelio.ToolsTests." & Guid.NewGuid().ToString("N")
         Dim Выбор = "Software\Microsoft\Windows\Shell\Associations\UrlAssociations\http\UserChoice"
         Try
