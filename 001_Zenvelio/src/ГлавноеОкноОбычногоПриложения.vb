@@ -285,8 +285,8 @@ Partial Public NotInheritable Class ГлавноеОкноОбычногоПри
     ''' Each call opens a new, separate calculator window with no owner.
     ''' </summary>
     Private Sub ShowCalculator()
-        Dim cальк As New ФормаКалькулятора
-        cальк.Show()
+        Dim Калькулятор As New ФормаКалькулятора
+        Калькулятор.Show()
     End Sub
 
     Private Sub КалькуляторToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles КалькуляторToolStripMenuItem1.Click
