@@ -1025,17 +1025,17 @@ Public Class Картинка
             ' their neighbours' sums.
             Dim sourceImg As Bitmap = CType(bmp.Clone(), Bitmap)
 
-            Dim sourceData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
-            Dim sourceDataPtr As BitmapData = sourceImg.LockBits(New Rectangle(0, 0, sourceImg.Width, sourceImg.Height), ImageLockMode.ReadOnly, Imaging.PixelFormat.Format24bppRgb)
+            Dim bmData As BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
+            Dim _sourceData As BitmapData = sourceImg.LockBits(New Rectangle(0, 0, sourceImg.Width, sourceImg.Height), ImageLockMode.ReadOnly, Imaging.PixelFormat.Format24bppRgb)
 
-            Dim pTargetData As IntPtr = sourceData.Scan0
-            Dim pSourceData As IntPtr = sourceDataPtr.Scan0
+            Dim pTargetData As IntPtr = bmData.Scan0
+            Dim pSourceData As IntPtr = _sourceData.Scan0
 
-            Dim stride As Integer = sourceData.Stride
+            Dim stride As Integer = bmData.Stride
             Dim strideX As Integer = stride * 2
             Dim width As Integer = bmp.Width - 2
             Dim height As Integer = bmp.Height - 2
-            Dim pEnd As Long = CLng(pTargetData) + sourceData.Stride * sourceData.Height
+            Dim pEnd As Long = CLng(pTargetData) + bmData.Stride * bmData.Height
 
             ' The 3×3 window starts at pSourceData. The result goes to the window's centre, one
             ' row down (stride) and one pixel right (+3 bytes).
@@ -1083,8 +1083,8 @@ Public Class Картинка
                 pSourceData += stride - width * 3
             Next
 
-            bmp.UnlockBits(sourceData)
-            sourceImg.UnlockBits(sourceDataPtr)
+            bmp.UnlockBits(bmData)
+            sourceImg.UnlockBits(_sourceData)
         End Sub
     End Class
 #End Region
