@@ -1781,7 +1781,7 @@ Public Class Картинка
         ' r.Next(degree) returns 0..degree − 1, so shifts run from −(degree \ 2) to degree − 1 −
         ' degree \ 2. Degree 5 gives −2..2 and degree 0 gives no shift. A negative degree makes
         ' Random.Next throw ArgumentOutOfRangeException.
-        Dim previus As Short = CType(degree \ 2, Short)
+        Dim halfDegree As Short = CType(degree \ 2, Short)
 
         ' A new Random is seeded from the clock on each call, so results differ between runs.
         Dim r As New Random()
@@ -1789,8 +1789,8 @@ Public Class Картинка
             px = position Mod width
             py = position \ width
 
-            offsetX = px + (r.Next(degree) - previus)
-            offsetY = py + (r.Next(degree) - previus)
+            offsetX = px + (r.Next(degree) - halfDegree)
+            offsetY = py + (r.Next(degree) - halfDegree)
 
             ' A source outside the image, or in row or column 0, leaves the pixel unchanged.
             If offsetX > 0 AndAlso offsetX < width AndAlso offsetY > 0 AndAlso offsetY < height Then
