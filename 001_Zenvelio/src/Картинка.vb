@@ -1655,8 +1655,7 @@ Public Class Картинка
         ApplyGrayscale(bmp)
         ' GetOtsuThreshold returns a grey level from 0 to 255, but ApplyThreshold compares the sum
         ' of all three channels. The level is therefore tripled: 120 becomes 360.
-        Dim OtsuThresholdResult As Integer = GetOtsuThreshold(bmp) * 3
-        ApplyThreshold(bmp, CShort(OtsuThresholdResult))
+        ApplyThreshold(bmp, CShort(GetOtsuThreshold(bmp) * 3))
     End Sub
 
     Private Shared Function PSum(ByVal init As Integer, ByVal [end] As Integer, ByVal hist As Integer()) As Single
