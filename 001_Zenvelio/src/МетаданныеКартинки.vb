@@ -109,7 +109,7 @@ Public Class МетаданныеКартинки
 		Dim dt As Date
 		' Reads the digitized date. The result of TryGetDateTime is ignored, so a missing tag
 		' leaves dt at Date.MinValue, matching the other fallbacks.
-		subIfDir.TryGetDateTime((CType(ExifDirectoryBase.TagDateTimeDigitized, Integer)), dt)
+		subIfDir.TryGetDateTime(ExifDirectoryBase.TagDateTimeDigitized, dt)
 		Return dt
 	   
 	End Function
