@@ -138,16 +138,16 @@ Public Class ФС
 			Return False
 		End If
 
-		For Each ффст As Файл In lst
-			Dim nd As String = ОбъединитьПути(ПутьКуда, ффст.Имя)
-			If( ффст.ЭтоКаталог() ) Then
-				If( Not КопироватьСодержимоеКаталога(ффст.ПолноеИмя, nd) ) Then
+		For Each элемент As Файл In lst
+			Dim nd As String = ОбъединитьПути(ПутьКуда, элемент.Имя)
+			If( элемент.ЭтоКаталог() ) Then
+				If( Not КопироватьСодержимоеКаталога(элемент.ПолноеИмя, nd) ) Then
 					Return False
 				End If
 			Else
 				' Files are always overwritten during a folder copy. The first failure stops the
 				' copy and leaves the files already copied in place.
-				If( Not КопироватьФайл(ффст.ПолноеИмя, nd, True) ) Then
+				If( Not КопироватьФайл(элемент.ПолноеИмя, nd, True) ) Then
 					Return False
 				End If
 			End If
