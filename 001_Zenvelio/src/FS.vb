@@ -254,11 +254,11 @@ Public Class ФС
 	<EnglishAlias("DeleteFile")>
 	Public Shared Function УдалитьФайл(ПутьКФайлу As String) As Boolean
 		m_LastError = ""
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
 		Try
 			' File.Delete does not throw for a missing file, so deleting a nonexistent path
 			' returns True.
-			IO.File.Delete(ОбычныйПутьККаталогу)
+			IO.File.Delete(ОбычныйПутьКФайлу)
 			Return True
 		Catch e As Exception
 			m_LastError = e.Message
@@ -634,15 +634,15 @@ Public Class ФС
 	<EnglishAlias("ReadText")>
 	Public Shared Function ПрочитатьТекст(ПутьКФайлу As String) As String
 		m_LastError = ""
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
 
 		Try
 			' A missing file is not an error: "" is returned and m_LastError stays empty.
-			If( Not IO.File.Exists(ОбычныйПутьККаталогу) ) Then
+			If( Not IO.File.Exists(ОбычныйПутьКФайлу) ) Then
 				Return ""
 			End If
 
-			Using stream As New IO.StreamReader(ОбычныйПутьККаталогу)
+			Using stream As New IO.StreamReader(ОбычныйПутьКФайлу)
 				Return stream.ReadToEnd()
 			End Using
 		Catch e As Exception
@@ -660,7 +660,7 @@ Public Class ФС
 	<EnglishAlias("ReadLine")>
 	Public Shared Function ПрочитатьСтроку(ПутьКФайлу As String, НомерСтроки As Integer) As String
 		m_LastError = ""
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
 
 		' Line numbers start at 1; zero or negative asks for no line and gives "".
 		If( НомерСтроки <= 0 ) Then
@@ -668,11 +668,11 @@ Public Class ФС
 		End If
 
 		Try
-			If( Not IO.File.Exists(ОбычныйПутьККаталогу) ) Then
+			If( Not IO.File.Exists(ОбычныйПутьКФайлу) ) Then
 				Return ""
 			End If
 
-			Using stream As New IO.StreamReader(ОбычныйПутьККаталогу)
+			Using stream As New IO.StreamReader(ОбычныйПутьКФайлу)
 				' Lines are read one by one from the start, so the cost grows with the line
 				' number.
 				For i As Integer = 1 To НомерСтроки
@@ -704,11 +704,11 @@ Public Class ФС
 	<EnglishAlias("WriteText")>
 	Public Shared Function ЗаписатьТекст(ПутьКФайлу As String, Текст As String) As Boolean
 		m_LastError = ""
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
 		Try
 			' StreamWriter(path) creates the file or overwrites it, writing UTF-8 without a byte
 			' order mark.
-			Using stream As New StreamWriter(ОбычныйПутьККаталогу)
+			Using stream As New StreamWriter(ОбычныйПутьКФайлу)
 				stream.Write(Текст)
 				Return True
 			End Using
@@ -742,11 +742,11 @@ Public Class ФС
 		' gives "tmp1A2B.tmp.log". That longer path is the one written and returned.
 		Dim tempName As String = ПолучитьИмяВременногоФайла()
 		Dim filename As String = tempName & Расширение
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(filename)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(filename)
 		Try
 			' The empty file made under the name without the extension is not the one written.
 			File.Delete(tempName)
-			Using stream As New StreamWriter(ОбычныйПутьККаталогу)
+			Using stream As New StreamWriter(ОбычныйПутьКФайлу)
 				stream.Write(Текст)
 				Return filename
 			End Using
@@ -777,12 +777,12 @@ Public Class ФС
 
 		Dim tempName As String = ПолучитьИмяВременногоФайла()
 		Dim filename As String = tempName & Расширение
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(filename)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(filename)
 		Try
 			' The empty file made under the name without the extension is not the one written.
 			File.Delete(tempName)
 			' FileMode.Create truncates the file if it already exists.
-			Using stream As New FileStream(ОбычныйПутьККаталогу, FileMode.Create )
+			Using stream As New FileStream(ОбычныйПутьКФайлу, FileMode.Create )
 				stream.Write(МассивБайтов,0,МассивБайтов.Length)
 				Return filename
 			End Using
@@ -802,10 +802,10 @@ Public Class ФС
 	<EnglishAlias("WriteLine")>
 	Public Shared Function ЗаписатьСтроку(ПутьКФайлу As String, НомерСтроки As Integer, Строка As String) As Boolean
 		m_LastError = ""
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
 		Try
-			If( Not IO.File.Exists(ОбычныйПутьККаталогу) ) Then
-				Using stream As New StreamWriter(ОбычныйПутьККаталогу)
+			If( Not IO.File.Exists(ОбычныйПутьКФайлу) ) Then
+				Using stream As New StreamWriter(ОбычныйПутьКФайлу)
 					For i As Integer = 1 To НомерСтроки-1
 						stream.WriteLine("")
 					Next
@@ -818,7 +818,7 @@ Public Class ФС
 				' Environment.NewLine, so the result uses platform line endings and ends with one.
 				Dim tempName As String = IO.Path.GetTempFileName()
 				Using stream2 As New IO.StreamWriter(tempName)
-					Using stream1 As New IO.StreamReader(ОбычныйПутьККаталогу)
+					Using stream1 As New IO.StreamReader(ОбычныйПутьКФайлу)
 						Dim n As Integer = 1
 						Do
 							Dim kStr As String = stream1.ReadLine()
@@ -846,7 +846,7 @@ Public Class ФС
 
 				' The original is replaced only after both Using blocks have closed, because the
 				' reader keeps the original open until then.
-				File.Copy( tempName, ОбычныйПутьККаталогу, True )
+				File.Copy( tempName, ОбычныйПутьКФайлу, True )
 				File.Delete(tempName)
 
 				Return True
@@ -866,10 +866,10 @@ Public Class ФС
 	<EnglishAlias("AppendLine")>
 	Public Shared Function ДобавитьСтроку(ПутьКФайлу As String, Строка As String) As Boolean
 		m_LastError = ""
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
 		Try
 			' Append mode creates the file if it is missing, so adding to a new path succeeds.
-			Using stream As New IO.StreamWriter(ОбычныйПутьККаталогу, True)
+			Using stream As New IO.StreamWriter(ОбычныйПутьКФайлу, True)
 				stream.WriteLine(Строка)
 			End Using
 			Return True
@@ -891,10 +891,10 @@ Public Class ФС
 	<EnglishAlias("InsertLine")>
 	Public Shared Function ВставитьСтроку(ПутьКФайлу As String, НомерСтроки As Integer, Строка As String) As Boolean
 		m_LastError = ""
-		Dim ОбычныйПутьККаталогу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
+		Dim ОбычныйПутьКФайлу As String = Environment.ExpandEnvironmentVariables(ПутьКФайлу)
 		Try
-			If( Not IO.File.Exists(ОбычныйПутьККаталогу) ) Then
-				Using stream As New StreamWriter(ОбычныйПутьККаталогу)
+			If( Not IO.File.Exists(ОбычныйПутьКФайлу) ) Then
+				Using stream As New StreamWriter(ОбычныйПутьКФайлу)
 					For i As Integer = 1 To НомерСтроки-1
 						stream.WriteLine("")
 					Next
@@ -904,7 +904,7 @@ Public Class ФС
 			Else
 				Dim tempName As String = IO.Path.GetTempFileName()
 				Using stream2 As New IO.StreamWriter(tempName)
-					Using stream1 As New IO.StreamReader(ОбычныйПутьККаталогу)
+					Using stream1 As New IO.StreamReader(ОбычныйПутьКФайлу)
 						Dim n As Integer = 1
 						Do
 							Dim kStr As String = stream1.ReadLine()
@@ -931,7 +931,7 @@ Public Class ФС
 
 				' Same replace-after-close order as in ЗаписатьСтроку: the temp file is copied
 				' over the original only once both streams are closed.
-				File.Copy( tempName, ОбычныйПутьККаталогу, True )
+				File.Copy( tempName, ОбычныйПутьКФайлу, True )
 				File.Delete(tempName)
 
 				Return True
