@@ -594,11 +594,11 @@ Public Class TCPКлиент
         Get
             If _client Is Nothing Then Return False
             Try
-                Dim так = _client.Client
+                Dim сокет = _client.Client
                 ' Poll waits 500 microseconds. Readable with zero bytes available means the peer
                 ' closed the connection, so the client counts as inactive even while Connected is
                 ' still True.
-                Return Not (так.Poll(500, SelectMode.SelectRead) AndAlso (так.Available = 0)) AndAlso так.Connected
+                Return Not (сокет.Poll(500, SelectMode.SelectRead) AndAlso (сокет.Available = 0)) AndAlso сокет.Connected
             Catch ex As Exception
                 ' Any exception, for example from a disposed socket, reports inactive.
                 Return False
