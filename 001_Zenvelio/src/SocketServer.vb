@@ -278,9 +278,9 @@ Public Class TCPСервер
             If _АвтоматическиЗавершатьСоединения Then client.Close()
         Catch ex As Exception
             ' Errors from EndAcceptTcpClient and from the notification procedure both land here,
-            ' and the loop keeps running because the next accept was already armed. The exception
-            ' is a failure of BeginAcceptTcpClient itself. With no error procedure, the exception
-            ' is swallowed.
+            ' and the loop keeps running because the next accept was already armed. A failure of
+            ' BeginAcceptTcpClient itself lands here too, and then the loop stops. With no error
+            ' procedure, the exception is swallowed.
             If _ОписаниеОповещения.ПроцедураОбработкиОшибок IsNot Nothing Then
                 _ОписаниеОповещения.ПроцедураОбработкиОшибок.DynamicInvoke(ex, _ОписаниеОповещения.ДополнительныеПараметры)
             End If
