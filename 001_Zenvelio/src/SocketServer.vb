@@ -140,8 +140,7 @@ Public Class TCPСервер
     Public Function ПринятьСоединение() As TCPКлиент
         ' Blocks with no timeout and no cancellation check. Before Старт it throws
         ' InvalidOperationException.
-        Dim TcpClient_ = _listener.AcceptTcpClient()
-        Return New TCPКлиент(TcpClient_)
+        Return New TCPКлиент(_listener.AcceptTcpClient())
     End Function
 
     ''' <summary>
@@ -170,8 +169,7 @@ Public Class TCPСервер
             If Not _listener.Pending() Then Return Nothing
         End If
 
-        Dim tempTcpClient_ = _listener.AcceptTcpClient()
-        Return New TCPКлиент(tempTcpClient_)
+        Return New TCPКлиент(_listener.AcceptTcpClient())
     End Function
 
     ''' <summary>
@@ -472,8 +470,7 @@ Public Class TCPКлиент
     <EnglishAlias("ReadBinaryData")> _
     Public Function ПрочитатьДвоичныеДанные(Optional КоличествоБайтов As Integer = 0) As ДвоичныеДанные
         Dim s As NetworkStream = _client.GetStream()
-        Dim data = ReadAllData(s, КоличествоБайтов).ToArray()
-        Return New ДвоичныеДанные(data)
+        Return New ДвоичныеДанные(ReadAllData(s, КоличествоБайтов).ToArray())
     End Function
 
     ''' <summary>
