@@ -611,12 +611,12 @@ Public Class TCPКлиент
     <EnglishAlias("WriteTimeout")> _
     Public Property ТаймаутОтправки() As Integer
         Get
-            Return CInt(_client.GetStream().WriteTimeout)
+            Return _client.GetStream().WriteTimeout
         End Get
         Set(ByVal value As Integer)
             ' NetworkStream accepts a positive value or -1 for infinite. GetStream throws if the
             ' client is not connected.
-            _client.GetStream().WriteTimeout = CInt(value)
+            _client.GetStream().WriteTimeout = value
         End Set
     End Property
 
@@ -627,11 +627,11 @@ Public Class TCPКлиент
     <EnglishAlias("ReadTimeout")> _
     Public Property ТаймаутЧтения() As Integer
         Get
-            Return CInt(_client.GetStream().ReadTimeout)
+            Return _client.GetStream().ReadTimeout
         End Get
         Set(ByVal value As Integer)
             ' The first Read in ReadAllData waits at most this long.
-            _client.GetStream().ReadTimeout = CInt(value)
+            _client.GetStream().ReadTimeout = value
         End Set
     End Property
 
