@@ -32,7 +32,7 @@ Namespace БД
         Public Function Выгрузить() As ТаблицаЗначений
 
             Dim result = New ТаблицаЗначений()
-            Dim column As СтрокаТаблицыЗначений
+            Dim row As СтрокаТаблицыЗначений
 
             ' Values are later set by field index i, so columns must be added in field order.
             For i = 0 To _reader.FieldCount - 1
@@ -44,13 +44,13 @@ Namespace БД
             Try
                 For Each record As DbDataRecord In _reader
 
-                    column = result.Добавить
+                    row = result.Добавить
 
                     For i = 0 To _reader.FieldCount - 1
                         ' Typed getters throw on DBNull, so NULL is checked first and stored as
                         ' Nothing.
                         If record.IsDBNull(i) Then
-                            column.Установить(i, Nothing)
+                            row.Установить(i, Nothing)
                             Continue For
                         End If
 
@@ -59,50 +59,50 @@ Namespace БД
                         Dim dt = record.GetFieldType(i)
 
                         If dt Is GetType(Integer) Then
-                            column.Установить(i, record.GetInt32(i))
+                            row.Установить(i, record.GetInt32(i))
                         ElseIf dt Is GetType(Long) Then
-                            column.Установить(i, record.GetInt64(i))
+                            row.Установить(i, record.GetInt64(i))
                         ElseIf dt Is GetType(Short) Then
-                            column.Установить(i, record.GetInt16(i))
+                            row.Установить(i, record.GetInt16(i))
                         ElseIf dt Is GetType(Byte) Then
-                            column.Установить(i, record.GetByte(i))
+                            row.Установить(i, record.GetByte(i))
                         ElseIf dt Is GetType(Char) Then
-                            column.Установить(i, record.GetChar(i))
+                            row.Установить(i, record.GetChar(i))
                         ElseIf dt Is GetType(Boolean) Then
-                            column.Установить(i, record.GetBoolean(i))
+                            row.Установить(i, record.GetBoolean(i))
 
                         ElseIf dt Is GetType(ULong) Then
                             ' DbDataRecord has no typed getters for unsigned types or SByte, so the
                             ' boxed value is converted.
-                            column.Установить(i, CULng(record.GetValue(i)))
+                            row.Установить(i, CULng(record.GetValue(i)))
                         ElseIf dt Is GetType(UInteger) Then
-                            column.Установить(i, CUInt(record.GetValue(i)))
+                            row.Установить(i, CUInt(record.GetValue(i)))
                         ElseIf dt Is GetType(UShort) Then
-                            column.Установить(i, CUShort(record.GetValue(i)))
+                            row.Установить(i, CUShort(record.GetValue(i)))
                         ElseIf dt Is GetType(SByte) Then
-                            column.Установить(i, CSByte(record.GetValue(i)))
+                            row.Установить(i, CSByte(record.GetValue(i)))
 
                         ElseIf dt Is GetType(Double) Then
-                            column.Установить(i, record.GetDouble(i))
+                            row.Установить(i, record.GetDouble(i))
                         ElseIf dt Is GetType(Single) Then
-                            column.Установить(i, record.GetFloat(i))
+                            row.Установить(i, record.GetFloat(i))
                         ElseIf dt Is GetType(Decimal) Then
-                            column.Установить(i, record.GetDecimal(i))
+                            row.Установить(i, record.GetDecimal(i))
 
                         ElseIf dt Is GetType(String) Then
-                            column.Установить(i, record.GetString(i))
+                            row.Установить(i, record.GetString(i))
 
                         ElseIf dt Is GetType(Date) Then
-                            column.Установить(i, record.GetDateTime(i))
+                            row.Установить(i, record.GetDateTime(i))
 
                         ElseIf dt Is GetType(Guid) Then
                             Dim _id As Object = New УникальныйИдентификатор(record.GetGuid(i))
-                            column.Установить(i, _id)
+                            row.Установить(i, _id)
                         ElseIf dt Is GetType(Byte()) Then
                             Dim _dt As Object = New ДвоичныеДанные(CType(record.GetValue(i), Byte()))
-                            column.Установить(i, _dt)
+                            row.Установить(i, _dt)
                         Else
-                            column.Установить(i, record.GetValue(i))
+                            row.Установить(i, record.GetValue(i))
                         End If
 
                     Next
