@@ -96,11 +96,9 @@ Namespace БД
                             row.Установить(i, record.GetDateTime(i))
 
                         ElseIf dt Is GetType(Guid) Then
-                            Dim _id As Object = New УникальныйИдентификатор(record.GetGuid(i))
-                            row.Установить(i, _id)
+                            row.Установить(i, New УникальныйИдентификатор(record.GetGuid(i)))
                         ElseIf dt Is GetType(Byte()) Then
-                            Dim _dt As Object = New ДвоичныеДанные(CType(record.GetValue(i), Byte()))
-                            row.Установить(i, _dt)
+                            row.Установить(i, New ДвоичныеДанные(CType(record.GetValue(i), Byte())))
                         Else
                             row.Установить(i, record.GetValue(i))
                         End If
