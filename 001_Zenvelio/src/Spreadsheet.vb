@@ -812,7 +812,7 @@ Public Class ТабличныйДокумент
     Public Sub Dispose() Implements IDisposable.Dispose
         ' Releases the current inner document; any document replaced earlier by a read is not
         ' reached here.
-        DirectCast(m_Doc, IDisposable).Dispose()
+        m_Doc.Dispose()
     End Sub
     <EnglishAlias("Dispose")>
     Public Sub Завершитель()
