@@ -810,8 +810,8 @@ Public Class ТабличныйДокумент
         Return st
     End Function
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Releases the current inner document; any document replaced earlier by a read is not
-        ' reached here.
+        ' Releases the current inner document; each read has already released the one it
+        ' replaced.
         m_Doc.Dispose()
     End Sub
     <EnglishAlias("Dispose")>
