@@ -400,17 +400,17 @@ Public NotInheritable Class Цвета
     Public Shared Function FromHSV(HSV As HSV) As Цвет
         ' Expects H in degrees 0..360 and S and V as fractions 0..1, the same ranges ToHSV
         ' returns.
-        Dim V As Double = 0
-        Dim p As Double = 0
-        Dim Q As Double = 0
+        Dim r As Double = 0
+        Dim g As Double = 0
+        Dim b As Double = 0
         Dim t As Double = 0
 
         ' Zero saturation means grey, so all three channels take the brightness and hue is
         ' ignored.
         If HSV.S = 0 Then
-            V = HSV.V
-            p = HSV.V
-            Q = HSV.V
+            r = HSV.V
+            g = HSV.V
+            b = HSV.V
         Else
             ' HSV is a Structure passed ByVal, so rewriting HSV.H here changes only this method's
             ' copy and never the caller's value. H is taken in degrees: 360 is treated as 0, and
@@ -429,43 +429,42 @@ Public NotInheritable Class Цвета
             Dim lP2 As Double = HSV.V * (1 - (HSV.S * f))
             Dim lP3 As Double = HSV.V * (1 - (HSV.S * (1 - f)))
 
-            ' V, p and Q hold red, green and blue, not value, p and q. With S = 1, V = 1 and H =
-            ' 90, this gives lP1 = 0, lP2 = 0.5 and lP3 = 0.5. Case 1 then yields red 0.5, green 1
-            ' and blue 0, which becomes (127, 255, 0).
+            ' With S = 1, V = 1 and H = 90, this gives lP1 = 0, lP2 = 0.5 and lP3 = 0.5. Case 1
+            ' then yields red 0.5, green 1 and blue 0, which becomes (127, 255, 0).
             Select Case lKey
                 Case 0
-                    V = HSV.V
-                    p = lP3
-                    Q = lP1
+                    r = HSV.V
+                    g = lP3
+                    b = lP1
                 Case 1
-                    V = lP2
-                    p = HSV.V
-                    Q = lP1
+                    r = lP2
+                    g = HSV.V
+                    b = lP1
                 Case 2
-                    V = lP1
-                    p = HSV.V
-                    Q = lP3
+                    r = lP1
+                    g = HSV.V
+                    b = lP3
                 Case 3
-                    V = lP1
-                    p = lP2
-                    Q = HSV.V
+                    r = lP1
+                    g = lP2
+                    b = HSV.V
                 Case 4
-                    V = lP3
-                    p = lP1
-                    Q = HSV.V
+                    r = lP3
+                    g = lP1
+                    b = HSV.V
                 ' Case Else covers sector 5, from 300 to under 360 degrees, and also any sector
                 ' number above 5.
                 Case Else
-                    V = HSV.V
-                    p = lP1
-                    Q = lP2
+                    r = HSV.V
+                    g = lP1
+                    b = lP2
             End Select
         End If
 
         ' Channels are expected in 0..1. Fix truncates before CByte, so 0.5 * 255 = 127.5 becomes
         ' 127 instead of being rounded. A product outside 0..255 makes CByte throw
         ' OverflowException.
-        Return New Цвет(CByte(Fix(V * 255)), CByte(Fix(p * 255)), CByte(Fix(Q * 255)))
+        Return New Цвет(CByte(Fix(r * 255)), CByte(Fix(g * 255)), CByte(Fix(b * 255)))
     End Function
 
     ''' <summary>
