@@ -403,7 +403,6 @@ Public NotInheritable Class Цвета
         Dim r As Double = 0
         Dim g As Double = 0
         Dim b As Double = 0
-        Dim t As Double = 0
 
         ' Zero saturation means grey, so all three channels take the brightness and hue is
         ' ignored.
