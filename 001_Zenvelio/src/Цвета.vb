@@ -221,7 +221,7 @@ Public NotInheritable Class Цвета
         Dim fDelta As Single = fMax - fMin
 
         ' Lightness is the middle of the largest and smallest channel, as a fraction 0..1.
-        Result.L = CSng((fMax + fMin) / 2.0F)
+        Result.L = (fMax + fMin) / 2.0F
 
         ' A zero spread means grey, so hue and saturation are both set to 0.
         If fDelta = 0 Then
