@@ -81,21 +81,21 @@ Public Class ПеречислительРяд
     ''' Compares against yielded values, which are function results when m_Func is set.
     ''' </summary>
     Private Function Contains(item As Integer) As Boolean Implements ICollection(Of Integer).Contains
-        Using z1 = GetEnumeratorImpl()
-            Do While z1.MoveNext
-                If item = z1.Current Then Return True
+        Using e = GetEnumeratorImpl()
+            Do While e.MoveNext
+                If item = e.Current Then Return True
             Loop
         End Using
         Return False
     End Function
 
     Private Sub CopyTo(array() As Integer, arrayIndex As Integer) Implements ICollection(Of Integer).CopyTo
-        Using z1 = GetEnumeratorImpl()
+        Using e = GetEnumeratorImpl()
             Dim ActualOffset As Integer = 0
-            Do While z1.MoveNext
+            Do While e.MoveNext
                 ' A short array fails with IndexOutOfRangeException after the earlier slots
                 ' are already written.
-                array(ActualOffset + arrayIndex) = z1.Current
+                array(ActualOffset + arrayIndex) = e.Current
                 ActualOffset += 1
             Loop
         End Using

@@ -88,21 +88,21 @@ Public Class ПеречислительРяд64
     ''' Compares against yielded values, which are function results when m_Func is set.
     ''' </summary>
     Private Function Contains(item As Long) As Boolean Implements ICollection(Of Long).Contains
-        Using z1 = GetEnumeratorImpl()
-            Do While z1.MoveNext
-                If item = z1.Current Then Return True
+        Using e = GetEnumeratorImpl()
+            Do While e.MoveNext
+                If item = e.Current Then Return True
             Loop
         End Using
         Return False
     End Function
 
     Private Sub CopyTo(array() As Long, arrayIndex As Integer) Implements ICollection(Of Long).CopyTo
-        Using z1 = GetEnumeratorImpl()
+        Using e = GetEnumeratorImpl()
             Dim ActualOffset As Int64 = 0
-            Do While z1.MoveNext
+            Do While e.MoveNext
                 ' The Long offset plus the Integer arrayIndex gives a Long index. A short
                 ' array fails partway, with the earlier slots already written.
-                array(ActualOffset + arrayIndex) = z1.Current
+                array(ActualOffset + arrayIndex) = e.Current
                 ActualOffset += 1
             Loop
         End Using

@@ -4,9 +4,9 @@ Partial Public Class ПеречислительРядТ(Of Т)
     ''' Compares against yielded values, which are function results.
     ''' </summary>
     Private Function Contains(item As Т) As Boolean Implements ICollection(Of Т).Contains
-        Using z1 = GetEnumeratorImpl()
-            Do While z1.MoveNext
-                If EqualityComparer(Of Т).Default.Equals(item, z1.Current) Then Return True
+        Using e = GetEnumeratorImpl()
+            Do While e.MoveNext
+                If EqualityComparer(Of Т).Default.Equals(item, e.Current) Then Return True
             Loop
         End Using
         Return False

@@ -80,10 +80,10 @@ Partial Public Class ПеречислительРядТ(Of Т)
     End Sub
 
     Private Sub CopyTo(array() As Т, arrayIndex As Integer) Implements ICollection(Of Т).CopyTo
-        Using z1 = GetEnumeratorImpl()
+        Using e = GetEnumeratorImpl()
             Dim ActualOffset As Integer = 0
-            Do While z1.MoveNext
-                array(ActualOffset + arrayIndex) = z1.Current
+            Do While e.MoveNext
+                array(ActualOffset + arrayIndex) = e.Current
                 ActualOffset += 1
             Loop
         End Using
