@@ -92,14 +92,14 @@ Public NotInheritable Class КвалификаторыЧисла
         If (fractionDigits > 26) Then
             fractionDigits = 26
         End If
-        Dim decMax As Decimal = DecPow(10, CInt((totalDigits - fractionDigits))) - 1D
+        Dim decMax As Decimal = DecPow(10, totalDigits - fractionDigits) - 1D
         decMax += ((DecPow(10, fractionDigits) - 1D) / DecPow(10, fractionDigits))
         Dim decResult As Decimal
         Try
             decResult = CType(oValue, Decimal)
             decResult = Math.Round(decResult, fractionDigits)
             If (decResult > decMax) Then
-                decResult = CDec(decMax)
+                decResult = decMax
             ElseIf (decResult < -decMax) Then
                 decResult = -decMax
             End If

@@ -1837,13 +1837,13 @@ Public Structure УниТип
     Private Function ConvertLongToType(ByVal Value As Long, ByVal tp As Type) As Object
         If tp Is (Value).GetType Then Return (Value)
         If tp Is GetType(Integer) Then Return (CInt(Value))
-        If tp Is GetType(Long) Then Return (CLng(Value))
+        If tp Is GetType(Long) Then Return (Value)
         If tp Is GetType(Double) Then Return (CDbl(Value))
         If tp Is GetType(Single) Then Return (CSng(Value))
         If tp Is GetType(Decimal) Then Return (CDec(Value))
         If tp Is GetType(ULong) Then Return (CULng(Value))
         If tp Is GetType(UIntPtr) Then Return (New UIntPtr(CULng(Value)))
-        If tp Is GetType(IntPtr) Then Return (New IntPtr(CLng(Value)))
+        If tp Is GetType(IntPtr) Then Return (New IntPtr(Value))
         If tp Is GetType(UInteger) Then Return (CUInt(Value))
         If tp Is GetType(UShort) Then Return (CUShort(Value))
         If tp Is GetType(Short) Then Return (CShort(Value))
@@ -1861,7 +1861,7 @@ Public Structure УниТип
         If tp Is (Value).GetType Then Return (Value)
         If tp Is GetType(Double) Then Return (CDbl(Value))
         If tp Is GetType(Single) Then Return (CSng(Value))
-        If tp Is GetType(Decimal) Then Return (CDec(Value))
+        If tp Is GetType(Decimal) Then Return (Value)
         If tp Is GetType(ULong) Then Return (CULng(Value))
         If tp Is GetType(Long) Then Return (CLng(Value))
         If tp Is GetType(UIntPtr) Then Return (New UIntPtr(CULng(Value)))
@@ -1881,7 +1881,7 @@ Public Structure УниТип
     ''' </summary>
     Private Function ConvertDoubleToType(ByVal Value As Double, ByVal tp As Type) As Object
         If tp Is (Value).GetType Then Return (Value)
-        If tp Is GetType(Double) Then Return (CDbl(Value))
+        If tp Is GetType(Double) Then Return (Value)
         If tp Is GetType(Single) Then Return (CSng(Value))
         If tp Is GetType(Decimal) Then Return (CDec(Value))
         If tp Is GetType(ULong) Then Return (CULng(Value))
