@@ -218,8 +218,7 @@ Public NotInheritable Class Структура(Of ТЗначение)
     Public Overrides Function Equals(obj As Object) As Boolean
         ' A structure with a different value type is never equal.
         If TypeOf obj Is Структура(Of ТЗначение) Then
-            Dim Structure2 As Структура(Of ТЗначение) = CType(obj, Структура(Of ТЗначение))
-            Return СтруктурыРавны(Structure2)
+            Return СтруктурыРавны(CType(obj, Структура(Of ТЗначение)))
         Else
             Return False
         End If

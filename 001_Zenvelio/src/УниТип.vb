@@ -314,14 +314,12 @@ Public Structure УниТип
         Try
             If Arguments Is Nothing Then Arguments = {}
             Dim Method As MethodInfo
-            Dim unitype As УниТип
 
             ' - Ищем точное соответствие
             Method = m_Type.GetMethod(name, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
 
             If Method IsNot Nothing Then
-                unitype = New УниТип(Method.Invoke(m_Object, Arguments))
-                Return unitype
+                Return New УниТип(Method.Invoke(m_Object, Arguments))
             End If
 
         Catch e As AmbiguousMatchException
@@ -338,8 +336,7 @@ Public Structure УниТип
                 If Method.Name.ToLower = name Then
                     Try
                         ' Пробуем его вызвать
-                        Dim unitype As New УниТип(Method.Invoke(m_Object, Arguments))
-                        Return unitype
+                        Return New УниТип(Method.Invoke(m_Object, Arguments))
                     Catch
                         ' Пробуем следующий метод
                     End Try
@@ -432,8 +429,7 @@ Public Structure УниТип
         ' looks for Item(String), and any other value type is converted with CInt and looks for
         ' Item(Int32). Every other outcome ends in the exception at the bottom.
         Try
-            Dim result As Object = NewLateBinding.LateGet(Instance, Type, MemberName, Arguments, ArgumentNames, TypeArguments, CopyBack)
-            Return result
+            Return NewLateBinding.LateGet(Instance, Type, MemberName, Arguments, ArgumentNames, TypeArguments, CopyBack)
         Catch
             ' The fallback applies only to exactly one argument. With none or several, the
             ' binder's error is dropped and the final exception is thrown.
