@@ -207,7 +207,7 @@ Public Class Точка
     ''' Возвращает Windows.Point соответствующего размера
     ''' </summary>
     Public Function PointD() As Windows.Point
-        Return New Windows.Point(CDbl(m_Left), CDbl(m_Top))
+        Return New Windows.Point(m_Left, m_Top)
     End Function
 
     ''' <summary>
