@@ -159,14 +159,14 @@ Public Structure Отступы
     Private Function RotateLeft(ByVal valueD As Double, nBits As Integer) As Integer
         ' Mod keeps the magnitude below Integer.MaxValue so CInt can't overflow. CInt rounds
         ' halves to even, so 2.5 becomes 2 and 3.5 becomes 4.
-        Dim value = CInt(If(valueD < 0, -valueD Mod 2147483647.0, valueD Mod 2147483647.0))
+        Dim value = CInt(If(valueD < 0, -valueD Mod Integer.MaxValue, valueD Mod Integer.MaxValue))
         nBits = nBits Mod 32
         Return (value << nBits) Or (value >> (32 - nBits))
     End Function
 
     <EnglishAlias("Horizontal")>
     Public Overrides Function GetHashCode() As Integer
-        Return CInt(If(_Слева < 0, -_Слева Mod 2147483647.0, _Слева Mod 2147483647.0)) Xor RotateLeft(_Сверху, 8) Xor RotateLeft(_Справа, 16) Xor RotateLeft(_Снизу, 24)
+        Return CInt(If(_Слева < 0, -_Слева Mod Integer.MaxValue, _Слева Mod Integer.MaxValue)) Xor RotateLeft(_Сверху, 8) Xor RotateLeft(_Справа, 16) Xor RotateLeft(_Снизу, 24)
     End Function
 
     <EnglishAlias("Horizontal")>
