@@ -143,7 +143,7 @@ Namespace WeifenLuo.WinFormsUI.Docking
         End Property
 
         Protected Overrides Sub StartDrag()
-            m_Host.DockPanel.BeginDrag(DirectCast(m_Host, ISplitterDragSource), RectangleToScreen(ClientRectangle))
+            m_Host.DockPanel.BeginDrag(m_Host, RectangleToScreen(ClientRectangle))
         End Sub
 
     End Class
