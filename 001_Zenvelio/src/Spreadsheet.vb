@@ -767,27 +767,21 @@ Public Class ТабличныйДокумент
     Public Sub Прочитать(ПолноеИмяФайла As String, Optional ИмяЛиста As String = "", Optional СпособЧтенияЗначений As Object = Nothing)
         ' Replaces the whole document and releases the old one. The file name is recorded only
         ' after the load succeeds.
-        Dim old = m_Doc
-        m_Doc = New SLDocument(ПолноеИмяФайла, ИмяЛиста)
-        old.Dispose()
+        ЗаменитьДокумент(New SLDocument(ПолноеИмяФайла, ИмяЛиста))
         ИспользуемоеИмяФайла = ПолноеИмяФайла
     End Sub
     <EnglishAlias("Read")>
     Public Sub Прочитать(Поток As System.IO.Stream, Optional ИмяЛиста As String = "", Optional СпособЧтенияЗначений As Object = Nothing)
         ' Replaces the whole document and releases the old one. The recorded file name is cleared
         ' because a stream has no name.
-        Dim old = m_Doc
-        m_Doc = New SLDocument(Поток, ИмяЛиста)
-        old.Dispose()
+        ЗаменитьДокумент(New SLDocument(Поток, ИмяЛиста))
         ИспользуемоеИмяФайла = ""
     End Sub
     <EnglishAlias("ReadFromStream")>
     Public Sub ПрочитатьИзПотока(Поток As System.IO.Stream, Optional ЗакрыватьПоток As Boolean = True) Implements ИПрочитатьИзПотока.ПрочитатьИзПотока
         ' The stream is closed only after the document has been built from it. Pass False to keep
         ' using the stream afterwards. The old document is released.
-        Dim old = m_Doc
-        m_Doc = New SLDocument(Поток, "")
-        old.Dispose()
+        ЗаменитьДокумент(New SLDocument(Поток, ""))
         If ЗакрыватьПоток Then Поток.Close()
     End Sub
     <EnglishAlias("WriteToStream")>
@@ -809,6 +803,14 @@ Public Class ТабличныйДокумент
         st.Seek(0, IO.SeekOrigin.Begin)
         Return st
     End Function
+    ''' <summary>
+    ''' Puts a newly read document in place of the current one and releases the old one.
+    ''' </summary>
+    Private Sub ЗаменитьДокумент(Документ As SLDocument)
+        Dim old = m_Doc
+        m_Doc = Документ
+        old.Dispose()
+    End Sub
     Public Sub Dispose() Implements IDisposable.Dispose
         ' Releases the current inner document; each read has already released the one it
         ' replaced.
